@@ -139,7 +139,7 @@ Public Class frmAufgabenListe
 Exit Sub
 
 err_Routine:
-        a = MsgBox("Fehler in Sub:" & vbCr & """subDatei_Lesen""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
+        gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & vbCr & """subDatei_Lesen""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
         ' Continues with the statement after the failing one, so the form still opens.
         Resume Next
 
@@ -283,7 +283,7 @@ Exit Sub
 
 err_Routine:
         ' The routine ends here. Outputs not yet written keep the values from the previous file.
-        a = MsgBox("Fehler in Sub:" & vbCr & """subDatei_Lesen""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
+        gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & vbCr & """subDatei_Lesen""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
 
     End Sub
 

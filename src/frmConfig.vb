@@ -7,18 +7,18 @@ Public Class frmConfig
                                        ByVal e As System.EventArgs) Handles cmdDefaultFolder.Click
         ' DefaultButton2 makes No the default, so Enter does not reset the path.
         If UCase(gstrAddOnSprache) = "DE" Then
-            MsgBox_Result = MsgBox("Standard-Verzeichnis einstellen: " & _
+            gvarMsgBoxAntwort = MsgBox("Standard-Verzeichnis einstellen: " & _
                                """" & gstrAddOnDefaultPath & """" & " ?", _
                                MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo, _
                                "Standardpfad einstellen?")
         Else
-            MsgBox_Result = MsgBox("Reset to default folder " & _
+            gvarMsgBoxAntwort = MsgBox("Reset to default folder " & _
                                """" & gstrAddOnDefaultPath & """" & " ?", _
                                MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo, _
                                "Default folder reset?")
         End If
         ' Global and text box are set together; nothing is written to the registry here.
-        If MsgBox_Result = vbYes Then
+        If gvarMsgBoxAntwort = vbYes Then
             gstrAddOnPath = gstrAddOnDefaultPath
             txtInstDirectory.Text = gstrAddOnDefaultPath
         End If
@@ -76,17 +76,17 @@ Public Class frmConfig
             If Not FSO.FileExists(strPfadStd & gstrEnthalteneDatei) Then
                 
                 If UCase(gstrAddOnSprache) = "DE" Then
-                    MsgBox_Result = MsgBox("Kann MSTS im gewählten Verzeichnis nicht finden!", _
+                    gvarMsgBoxAntwort = MsgBox("Kann MSTS im gewählten Verzeichnis nicht finden!", _
                                         MsgBoxStyle.OkCancel, _
                                         "Wo ist MSTS?")
                 Else
-                    MsgBox_Result = MsgBox("Can't find MSTS in selected folder!", _
+                    gvarMsgBoxAntwort = MsgBox("Can't find MSTS in selected folder!", _
                                         MsgBoxStyle.OkCancel, _
                                         "Where is MSTS?")
                 End If
                 ' OK repeats the loop, which reopens the dialog from the stored path, not from the
                 ' rejected folder.
-                If MsgBox_Result = vbOK Then
+                If gvarMsgBoxAntwort = vbOK Then
                 Else
                     Exit Sub
                 End If
@@ -158,15 +158,15 @@ Public Class frmConfig
             If Not FSO.FileExists(strPfadStd & gstrEnthalteneDatei) Then
                 
                 If UCase(gstrAddOnSprache) = "DE" Then
-                    MsgBox_Result = MsgBox("Kann Open Rails im gewählten Verzeichnis nicht finden!", _
+                    gvarMsgBoxAntwort = MsgBox("Kann Open Rails im gewählten Verzeichnis nicht finden!", _
                                         MsgBoxStyle.OkCancel, _
                                         "Wo ist Open Rails?")
                 Else
-                    MsgBox_Result = MsgBox("Can't find Open Rails in selected folder!", _
+                    gvarMsgBoxAntwort = MsgBox("Can't find Open Rails in selected folder!", _
                                         MsgBoxStyle.OkCancel, _
                                         "Where is Open Rails?")
                 End If
-                If MsgBox_Result = vbOK Then
+                If gvarMsgBoxAntwort = vbOK Then
                 Else
                     Exit Sub
                 End If
@@ -548,14 +548,14 @@ Public Class frmConfig
         End If
         If pblnIsMSTS = True Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                MsgBox_Result = MsgBox("Die Deinstallation kann nicht durchgeführt werden, weil das AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " nicht dem Originalzustand entspricht:" & vbCr & vbCr _
+                gvarMsgBoxAntwort = MsgBox("Die Deinstallation kann nicht durchgeführt werden, weil das AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " nicht dem Originalzustand entspricht:" & vbCr & vbCr _
                                        & strMeldung & vbCr & vbCr _
                                        & "Möglicherweise sind AddOn- und MSTS-Verzeichnis gleich!", _
                                        MsgBoxStyle.AbortRetryIgnore _
                                        Or MsgBoxStyle.YesNo, _
                                        "Deinstallation nicht möglich!")
             Else
-                MsgBox_Result = MsgBox("The uninstallation can not be performed because the addon path of " & """" & gstrAddOnName & """" & " does not match the original status:" & vbCr & vbCr _
+                gvarMsgBoxAntwort = MsgBox("The uninstallation can not be performed because the addon path of " & """" & gstrAddOnName & """" & " does not match the original status:" & vbCr & vbCr _
                                        & strMeldung & vbCr & vbCr _
                                        & "Maybe addon and MSTS path are the same!", _
                                        MsgBoxStyle.AbortRetryIgnore _
@@ -567,7 +567,7 @@ Public Class frmConfig
             If strMeldung > "" Then
                 If blnWarnen = True Then
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        MsgBox_Result = MsgBox("!!! Möglicherweise sind AddOn und MSTS-Verzeichnis gleich ?!!!" & vbCr & vbCr _
+                        gvarMsgBoxAntwort = MsgBox("!!! Möglicherweise sind AddOn und MSTS-Verzeichnis gleich ?!!!" & vbCr & vbCr _
                                                & "Beim Deinstallieren könnte daher die gesamte MSTS-Installation beschädigt werden." & vbCr _
                                                & "Im AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " wurden seit der Installation Änderungen vorgenommen:" & vbCr & vbCr _
                                                & strMeldung & vbCr & vbCr _
@@ -578,7 +578,7 @@ Public Class frmConfig
                                                Or MsgBoxStyle.YesNo, _
                                                "Wirklich deinstallieren?")
                     Else
-                        MsgBox_Result = MsgBox("!!! Maybe addon and MSTS path are the same ?!!!" & vbCr & vbCr _
+                        gvarMsgBoxAntwort = MsgBox("!!! Maybe addon and MSTS path are the same ?!!!" & vbCr & vbCr _
                                                & "Uninstalling the addon could therefore damage the whole MSTS installation on Your computer." & vbCr _
                                                & "In the addon directory of " & """" & gstrAddOnName & """" & " changes were made since the installation:" & vbCr & vbCr _
                                                & strMeldung & vbCr & vbCr _
@@ -591,14 +591,14 @@ Public Class frmConfig
                     End If
                 Else
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        MsgBox_Result = MsgBox("Das AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " ist nicht mehr im Originalzustand! Es wurden Änderugen vorgenommen:" & vbCr & vbCr _
+                        gvarMsgBoxAntwort = MsgBox("Das AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " ist nicht mehr im Originalzustand! Es wurden Änderugen vorgenommen:" & vbCr & vbCr _
                                                & strMeldung & vbCr & vbCr _
                                                & "Soll das Verzeichnis unter diesen Umständen wirklich gelöscht werden?", _
                                                MsgBoxStyle.DefaultButton2 _
                                                Or MsgBoxStyle.YesNo, _
                                                "Wirklich deinstallieren?")
                     Else
-                        MsgBox_Result = MsgBox("The addon path of " & """" & gstrAddOnName & """" & " does not match the original status! There are changes made:" & vbCr & vbCr _
+                        gvarMsgBoxAntwort = MsgBox("The addon path of " & """" & gstrAddOnName & """" & " does not match the original status! There are changes made:" & vbCr & vbCr _
                                                & strMeldung & vbCr & vbCr _
                                                & "Do you really want to delete the directory under these circumstances?", _
                                                MsgBoxStyle.DefaultButton2 _
@@ -606,7 +606,7 @@ Public Class frmConfig
                                                "Really uninstall?")
                     End If
                 End If
-                If MsgBox_Result = MsgBoxResult.Yes Then
+                If gvarMsgBoxAntwort = MsgBoxResult.Yes Then
                     strMeldung = ""
                 End If
             Else
@@ -626,19 +626,19 @@ Public Class frmConfig
         FSO = CreateObject("Scripting.FileSystemObject")
 
         If UCase(gstrAddOnSprache) = "DE" Then
-            MsgBox_Result = MsgBox("Wollen Sie Streckendateien zu " & """" & gstrAddOnName & """" & " wirklich löschen?", _
+            gvarMsgBoxAntwort = MsgBox("Wollen Sie Streckendateien zu " & """" & gstrAddOnName & """" & " wirklich löschen?", _
                                         MsgBoxStyle.DefaultButton2 _
                                         Or MsgBoxStyle.YesNo, _
                                         "Wirklich löschen?")
         Else
-            MsgBox_Result = MsgBox("Do You really want to delete the route files of " & """" & gstrAddOnName & """" & " ?", _
+            gvarMsgBoxAntwort = MsgBox("Do You really want to delete the route files of " & """" & gstrAddOnName & """" & " ?", _
                                         MsgBoxStyle.DefaultButton2 _
                                         Or MsgBoxStyle.YesNo, _
                                         "Really delete?")
         End If
 
         ' With a Yes/No box, anything other than No is Yes.
-        If MsgBox_Result = vbNo Then
+        If gvarMsgBoxAntwort = vbNo Then
             Exit Sub
         End If
 
@@ -647,10 +647,10 @@ Public Class frmConfig
         strFehlmeldung = fncCheckIfAddOnPathIsMSTSPath()
 
         If strFehlmeldung = "" Then
-            ' MsgBox_Result is global, and the check above may have replaced it with its own
+            ' gvarMsgBoxAntwort is global, and the check above may have replaced it with its own
             ' answer. When the findings are empty it is Yes in either case: the first answer
             ' stands, or the warning was confirmed.
-            If FSO.FolderExists(gstrAddOnPath) And MsgBox_Result = vbYes Then
+            If FSO.FolderExists(gstrAddOnPath) And gvarMsgBoxAntwort = vbYes Then
 
                 ' Controls are disabled directly, not through subConfigEnable, so there is no
                 ' saved state to restore. The form is expected to end after this, through
@@ -792,12 +792,12 @@ Public Class frmConfig
                 ' FormClosed end the program.
                 lblAnzeige.Text = ""
                 If UCase(gstrAddOnSprache) = "DE" Then
-                    MsgBox_Result = MsgBox("""" & gstrAddOnName & """" & " ist jetzt deinstalliert.", _
+                    gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " ist jetzt deinstalliert.", _
                                             MsgBoxStyle.YesNo _
                                             Or MsgBoxStyle.AbortRetryIgnore, _
                                             "Dieser Zug ist abgefahren!")
                 Else
-                    MsgBox_Result = MsgBox("""" & gstrAddOnName & """" & " is now uninstalled.", _
+                    gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " is now uninstalled.", _
                                             MsgBoxStyle.YesNo _
                                             Or MsgBoxStyle.AbortRetryIgnore, _
                                             "This train has departed!")
@@ -1007,7 +1007,7 @@ subPfadLoeschen_Error:
             frmInstallHelp.ShowDialog(Me)
         ElseIf UCase(gstrMSTSPath) = UCase(txtInstDirectory.Text) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                MsgBox_Result = MsgBox("Der gewählte Pfad für " & """" & gstrAddOnName & """" & ":" & vbCr _
+                gvarMsgBoxAntwort = MsgBox("Der gewählte Pfad für " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & gstrMSTSPath & vbCr & vbCr _
                                         & "ist identisch mit dem Pfad von Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Geben Sie einen anderen Pfad an.", _
@@ -1015,7 +1015,7 @@ subPfadLoeschen_Error:
                                                 MsgBoxStyle.YesNo, _
                                            "Installationsverzeichnis falsch!")
             Else
-                MsgBox_Result = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
+                gvarMsgBoxAntwort = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & gstrMSTSPath & vbCr & vbCr _
                                         & "is identical to the path of Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Enter a different path.", _
@@ -1025,7 +1025,7 @@ subPfadLoeschen_Error:
             End If
         ElseIf FSO.FileExists(txtInstDirectory.Text & "train.exe") Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                MsgBox_Result = MsgBox("Der gewählte Pfad für " & """" & gstrAddOnName & """" & ":" & vbCr _
+                gvarMsgBoxAntwort = MsgBox("Der gewählte Pfad für " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & txtInstDirectory.Text & vbCr & vbCr _
                                         & "ist identisch mit einem Pfad von Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Geben Sie einen anderen Pfad an.", _
@@ -1033,7 +1033,7 @@ subPfadLoeschen_Error:
                                                 MsgBoxStyle.YesNo, _
                                            "Installationsverzeichnis falsch!")
             Else
-                MsgBox_Result = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
+                gvarMsgBoxAntwort = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & txtInstDirectory.Text & vbCr & vbCr _
                                         & "is identical to the path of Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Enter a different path.", _
@@ -1045,12 +1045,12 @@ subPfadLoeschen_Error:
             ' Length 3 or less means a bare drive such as "D:\", which is rejected.
             If Len(Trim(txtInstDirectory.Text)) <= 3 Then
                 If UCase(gstrAddOnSprache) = "DE" Then
-                    MsgBox_Result = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
+                    gvarMsgBoxAntwort = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
                                                     MsgBoxStyle.AbortRetryIgnore Or _
                                                     MsgBoxStyle.YesNo, _
                                                "Installationsverzeichnis falsch!")
                 Else
-                    MsgBox_Result = MsgBox("Installation path to short! Enter a subfolder!", _
+                    gvarMsgBoxAntwort = MsgBox("Installation path to short! Enter a subfolder!", _
                                                     MsgBoxStyle.AbortRetryIgnore Or _
                                                     MsgBoxStyle.YesNo, _
                                                "Installation path wrong!")
@@ -1060,28 +1060,28 @@ subPfadLoeschen_Error:
 
                     If gblnAddOnUpDate01BereitsInstalliert = False Then
                         If UCase(gstrAddOnSprache) = "DE" Then
-                            MsgBox_Result = MsgBox("Die Installation von " & gstrAddOnName & " jetzt beginnen?", _
+                            gvarMsgBoxAntwort = MsgBox("Die Installation von " & gstrAddOnName & " jetzt beginnen?", _
                                                     MsgBoxStyle.YesNo, _
                                                     "Installation ausführen")
                         Else
-                            MsgBox_Result = MsgBox("Start the installation of " & gstrAddOnName & " now?", _
+                            gvarMsgBoxAntwort = MsgBox("Start the installation of " & gstrAddOnName & " now?", _
                                                     MsgBoxStyle.YesNo, _
                                                     "Start installation")
                         End If
                     Else
                         If UCase(gstrAddOnSprache) = "DE" Then
-                            MsgBox_Result = MsgBox("""" & gstrAddOnName & """" & " wird erneut installiert!", _
+                            gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " wird erneut installiert!", _
                                                     MsgBoxStyle.DefaultButton2 _
                                                     Or MsgBoxStyle.YesNo, _
                                                     "Installation überschreiben?")
                         Else
-                            MsgBox_Result = MsgBox("""" & gstrAddOnName & """" & " will be restored!", _
+                            gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " will be restored!", _
                                                     MsgBoxStyle.DefaultButton2 _
                                                     Or MsgBoxStyle.YesNo, _
                                                     "Installation overwrite?")
                         End If
                     End If
-                    If MsgBox_Result = vbYes Then
+                    If gvarMsgBoxAntwort = vbYes Then
                         blnWirklichWiederInstallieren = True
                     Else
                         subConfigEnableRestore()
@@ -1194,16 +1194,16 @@ subPfadLoeschen_Error:
                     FSO.copyfile(CurDir() & "\" & gstrAddOnNameEXE, gstrAddOnPath & gstrAddOnNameEXE, True)
 
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        MsgBox_Result = MsgBox("Verknüpfungen für " & gstrAddOnName & " auf dem Desktop erstellen?", _
+                        gvarMsgBoxAntwort = MsgBox("Verknüpfungen für " & gstrAddOnName & " auf dem Desktop erstellen?", _
                                                 MsgBoxStyle.YesNo, _
                                                 "Verknüpfungen erstellen?")
                     Else
-                        MsgBox_Result = MsgBox("Create links on desktop for " & gstrAddOnName & "?", _
+                        gvarMsgBoxAntwort = MsgBox("Create links on desktop for " & gstrAddOnName & "?", _
                                                 MsgBoxStyle.YesNo, _
                                                 "Create links?")
                     End If
 
-                    If MsgBox_Result = vbYes Then
+                    If gvarMsgBoxAntwort = vbYes Then
                         subDesktopLnksErstellen()
                     End If
                 End If
@@ -1232,12 +1232,12 @@ subPfadLoeschen_Error:
             Else
                 If Len(Trim(gstrAddOnPath)) <= 3 Then
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        MsgBox_Result = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
+                        gvarMsgBoxAntwort = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
                                                     MsgBoxStyle.AbortRetryIgnore Or _
                                                     MsgBoxStyle.YesNo, _
                                                "Installationsverzeichnis falsch!")
                     Else
-                        MsgBox_Result = MsgBox("Installation path to short! Enter a subfolder!", _
+                        gvarMsgBoxAntwort = MsgBox("Installation path to short! Enter a subfolder!", _
                                                     MsgBoxStyle.AbortRetryIgnore Or _
                                                     MsgBoxStyle.YesNo, _
                                                "Installation path wrong!")
@@ -1442,7 +1442,7 @@ subCopyFiles_Error:
 ' Shows the error in German and continues with the next level.
 subCreateFolder_Error:
         blnSuccess = False
-        MsgBox_Result = MsgBox("Fehler in Sub:" & vbCr & """subCreateFolder""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
+        gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & vbCr & """subCreateFolder""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
         Resume Next
 
     End Sub

@@ -120,9 +120,9 @@ Public Class frmHaupt
             frmConfig.ShowDialog(Me)
         Else
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox("Konfiguration zur Zeit nicht möglich!" & Chr(13) & Chr(10) & "Beenden Sie zunächst Microsoft Train Simulator!", Title:="Microsoft Train Simulator verhindert Konfiguration!")
+                gvarMsgBoxAntwort = MsgBox("Konfiguration zur Zeit nicht möglich!" & Chr(13) & Chr(10) & "Beenden Sie zunächst Microsoft Train Simulator!", Title:="Microsoft Train Simulator verhindert Konfiguration!")
             Else
-                a = MsgBox("Configuration not possible at this moment!" & Chr(13) & Chr(10) & "Finish Microsoft Train Simulator first!", Title:="Microsoft Train Simulator disables Configuration!")
+                gvarMsgBoxAntwort = MsgBox("Configuration not possible at this moment!" & Chr(13) & Chr(10) & "Finish Microsoft Train Simulator first!", Title:="Microsoft Train Simulator disables Configuration!")
             End If
         End If
     End Sub
@@ -413,8 +413,8 @@ ProcError:
         ' chosen folder contains ROUTES\<route>\<trk file>, or the user answers No, which ends the
         ' process.
         If Not oFSO.FolderExists(gstrAddOnPath) Then
-            a = 0
-            While Not a = 1
+            gvarMsgBoxAntwort = 0
+            While Not gvarMsgBoxAntwort = 1
                 strAktuellerPfad = gfncAddOnPfadWaehlen(gstrAddOnPath, "\ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnTRKDatei)
                 If oFSO.FolderExists(strAktuellerPfad) And oFSO.FileExists(strAktuellerPfad & "ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnTRKDatei) Then
                     gblnAddOnBereitsInstalliert = True
@@ -430,17 +430,17 @@ ProcError:
                 End If
                 If oFSO.FileExists(strAktuellerPfad & "\ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnTRKDatei) Then
                     gstrAddOnPath = strAktuellerPfad
-                    a = 1
+                    gvarMsgBoxAntwort = 1
                     subCaptionsHauptForm()
                 Else
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        a = MsgBox("Der Pfad sollte auf das Verzeichnis " & Chr(34) & "Usedom_in_den_1920ern" & Chr(34) & " verweisen." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Pfad erneut wählen?", _
+                        gvarMsgBoxAntwort = MsgBox("Der Pfad sollte auf das Verzeichnis " & Chr(34) & "Usedom_in_den_1920ern" & Chr(34) & " verweisen." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Pfad erneut wählen?", _
                         vbYesNo, Title:="Der gewählte AddOn-Pfad ist leider falsch!")
                     Else
-                        a = MsgBox("The path should point to folder " & Chr(34) & "Usedom_in_den_1920ern" & Chr(34) & "." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "New search for path?", _
+                        gvarMsgBoxAntwort = MsgBox("The path should point to folder " & Chr(34) & "Usedom_in_den_1920ern" & Chr(34) & "." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "New search for path?", _
                         vbYesNo, Title:="The chosen AddOn path is wrong!")
                     End If
-                    If a = vbNo Then
+                    If gvarMsgBoxAntwort = vbNo Then
                         End
                     End If
                 End If
@@ -510,10 +510,10 @@ ProcError:
         ' path existed, it keeps the value it had before subStart.
         If gblnAddOnBereitsInstalliert = False Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox("Das AddOn " & Chr(34) & gstrAddOnOriginalName & Chr(34) & " ist nicht installiert!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Das Programm wird nun beendet.", _
+                gvarMsgBoxAntwort = MsgBox("Das AddOn " & Chr(34) & gstrAddOnOriginalName & Chr(34) & " ist nicht installiert!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Das Programm wird nun beendet.", _
                 Title:="AddOn nicht gefunden!")
             Else
-                a = MsgBox("The addon " & Chr(34) & gstrAddOnOriginalName & Chr(34) & " is not installed!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "The Program exits now.", _
+                gvarMsgBoxAntwort = MsgBox("The addon " & Chr(34) & gstrAddOnOriginalName & Chr(34) & " is not installed!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "The Program exits now.", _
                 Title:="Addon not found!")
             End If
             End
@@ -529,11 +529,11 @@ ProcExit:
         Exit Sub
 ProcError:
         If Len(mstrFehlerText) > 0 Then
-            a = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
+            gvarMsgBoxAntwort = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
         End If
         ' This generic message always follows the staged one, and Resume Next continues with the
         ' line after the one that failed.
-        a = MsgBox("Fehler in Sub:" & Chr(13) & Chr(34) & "subStart" & Chr(34) & Chr(13) & Chr(13) & Err.Description & Chr(13) & "Fehlernummer: " & Err.Number)
+        gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & Chr(13) & Chr(34) & "subStart" & Chr(34) & Chr(13) & Chr(13) & Err.Description & Chr(13) & "Fehlernummer: " & Err.Number)
         Resume Next
         Resume Next
     End Sub
@@ -545,17 +545,17 @@ ProcError:
         oFSO = CreateObject("Scripting.FileSystemObject")
         If fncCheckObTrainNichtInTaskManager() Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox("Train Simulator läuft bereits!", Title:=gstrAddOnName)
+                gvarMsgBoxAntwort = MsgBox("Train Simulator läuft bereits!", Title:=gstrAddOnName)
             Else
-                a = MsgBox("Train Simulator is already running!", Title:=gstrAddOnName)
+                gvarMsgBoxAntwort = MsgBox("Train Simulator is already running!", Title:=gstrAddOnName)
             End If
             Exit Sub
         End If
         If Not oFSO.FolderExists(gstrAddOnPath) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
             Else
-                a = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -575,9 +575,9 @@ ProcError:
             End If
         Else
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " ist nicht korrekt installiert?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " ist nicht korrekt installiert?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " korrekt installiert?")
             Else
-                a = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " is not correct installed?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " is not correct installed?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -678,7 +678,7 @@ ProcExit:
 ProcError:
         ' An error jumps here and the sub ends after the message; the remaining steps of the
         ' launch are not run.
-        a = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
+        gvarMsgBoxAntwort = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
 
     End Sub
     Private Sub subORAufruf()
@@ -690,9 +690,9 @@ ProcError:
         oFSO = CreateObject("Scripting.FileSystemObject")
         If Not oFSO.FolderExists(gstrAddOnPath) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                a = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
             Else
-                a = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -725,17 +725,17 @@ ProcError:
                 End If
                 If Not oFSO.FileExists(strStartPfad & gstrEnthalteneDatei) Then
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        a = MsgBox("Kann Open Rails im gewählten Verzeichnis nicht finden!", vbOKCancel, "Wo ist Open Rails?")
+                        gvarMsgBoxAntwort = MsgBox("Kann Open Rails im gewählten Verzeichnis nicht finden!", vbOKCancel, "Wo ist Open Rails?")
                     Else
-                        a = MsgBox("Can't find Open Rails in selected folder!", vbOKCancel, "Where is Open Rails?")
+                        gvarMsgBoxAntwort = MsgBox("Can't find Open Rails in selected folder!", vbOKCancel, "Where is Open Rails?")
                     End If
-                    If a = vbOK Then
+                    If gvarMsgBoxAntwort = vbOK Then
                         Continue While
                     End If
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        a = MsgBox("Start von Open Rails abgebrochen.", vbAbortRetryIgnore + vbYesNo, "Open Rails nicht gefunden!")
+                        gvarMsgBoxAntwort = MsgBox("Start von Open Rails abgebrochen.", vbAbortRetryIgnore + vbYesNo, "Open Rails nicht gefunden!")
                     Else
-                        a = MsgBox("Start of Open Rails canceled.", vbAbortRetryIgnore + vbYesNo, "Open Rails not found!")
+                        gvarMsgBoxAntwort = MsgBox("Start of Open Rails canceled.", vbAbortRetryIgnore + vbYesNo, "Open Rails not found!")
                     End If
                     Exit Sub
                 End If
@@ -763,9 +763,9 @@ ProcError:
                 ' A missing ACTIVITIES folder ends the process after the message.
                 cmdORStart.Enabled = False
                 If UCase(gstrAddOnSprache) = "DE" Then
-                    a = MsgBox("Kein Activity-Verzeichnis gefunden!" & vbCrLf & vbCrLf & "Das Addon ist nicht (mehr) installiert. Das Programm wird nun beendet.", Title:="Activity-Verzeichnis nicht gefunden!")
+                    gvarMsgBoxAntwort = MsgBox("Kein Activity-Verzeichnis gefunden!" & vbCrLf & vbCrLf & "Das Addon ist nicht (mehr) installiert. Das Programm wird nun beendet.", Title:="Activity-Verzeichnis nicht gefunden!")
                 Else
-                    a = MsgBox("Activity folder not found!" & vbCrLf & vbCrLf & "The addon is not (anymore) installed. The Program exits now.", Title:="Activity folder not found!")
+                    gvarMsgBoxAntwort = MsgBox("Activity folder not found!" & vbCrLf & vbCrLf & "The addon is not (anymore) installed. The Program exits now.", Title:="Activity folder not found!")
                 End If
                 End
             End If
@@ -773,7 +773,7 @@ ProcError:
 ProcExit:
         Exit Sub
 ProcError:
-        a = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
+        gvarMsgBoxAntwort = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
 
     End Sub
     Private Sub subInstallation()

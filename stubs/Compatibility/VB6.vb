@@ -1,0 +1,64 @@
+' Stand-in for Microsoft.VisualBasic.Compatibility.VB6.DirListBox and DriveListBox: only the members
+' the program calls (Path, Drive, Change); the rest comes from ListBox and ComboBox.
+Namespace Microsoft.VisualBasic.Compatibility.VB6
+
+    ''' <summary>Lists the sub-folders of Path; a double-click on one makes it the new Path.</summary>
+    Public Class DirListBox
+        Inherits ListBox
+
+        Private mstrPath As String = Directory.GetCurrentDirectory()
+
+        Public Event Change As EventHandler
+
+        Public Property Path As String
+            Get
+                Return mstrPath
+            End Get
+            Set(value As String)
+                If Not Directory.Exists(value) Then Throw New DirectoryNotFoundException(value)
+                mstrPath = value
+                Items.Clear()
+                For Each strOrdner In Directory.GetDirectories(value)
+                    Items.Add(IO.Path.GetFileName(strOrdner))
+                Next
+                RaiseEvent Change(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnDoubleClick(e As EventArgs)
+            MyBase.OnDoubleClick(e)
+            If SelectedItem IsNot Nothing Then
+                Path = mstrPath.TrimEnd("\"c, "/"c) & "\" & SelectedItem.ToString()
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>Lists the drives (mount points); Drive selects the one that holds a path.</summary>
+    Public Class DriveListBox
+        Inherits ComboBox
+
+        Public Sub New()
+            DropDownStyle = ComboBoxStyle.DropDownList
+            For Each objDrive In DriveInfo.GetDrives()
+                Items.Add(objDrive.Name)
+            Next
+        End Sub
+
+        Public Property Drive As String
+            Get
+                Return CStr(SelectedItem)
+            End Get
+            Set(value As String)
+                Dim strVoll = IO.Path.GetFullPath(value.Replace("\"c, IO.Path.DirectorySeparatorChar))
+                Dim strBester As String = Nothing
+                For Each strLaufwerk As String In Items
+                    If (strVoll & "/").StartsWith(strLaufwerk.TrimEnd("/"c) & "/") AndAlso (strBester Is Nothing OrElse strLaufwerk.Length > strBester.Length) Then
+                        strBester = strLaufwerk
+                    End If
+                Next
+                SelectedItem = strBester
+            End Set
+        End Property
+    End Class
+
+End Namespace
