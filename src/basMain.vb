@@ -273,6 +273,13 @@ Module basMain
                 aktDir = aktDir & "\"
             End If
 
+            ' At the first start, before the stick holds settings, the language is chosen first.
+            If Not objFSO.FileExists(gstrUSBStickPath & "Daten\" & gstrAddOnNameROUTE & ".ini") Then
+                Do While Not gblnSpracheGewaehlt
+                    frmSprache.ShowDialog()
+                Loop
+            End If
+
             ' Blocks until frmHaupt closes, then Main returns and the program ends.
             Application.Run(frmHaupt)
         Else        'gintAppZaehler > 0

@@ -14,6 +14,7 @@ Public Class frmAufgabenListe
 
         End If
 
+        Me.Close()
         Me.Dispose()
 
     End Sub

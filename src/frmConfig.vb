@@ -1,6 +1,7 @@
 Public Class frmConfig
     Private Sub cmdClose_Click(ByVal sender As Object, _
                                ByVal e As System.EventArgs) Handles cmdClose.Click
+        Me.Close()
         Me.Dispose()
     End Sub
     Private Sub cmdDefaultFolder_Click(ByVal sender As Object, _
@@ -988,6 +989,7 @@ subPfadLoeschen_Error:
     ''' </summary>
     Private Sub cmdInstalliere_Click(ByVal sender As System.Object, _
                                      ByVal e As System.EventArgs) Handles cmdInstalliere.Click
+        On Error GoTo cmdInstalliere_Error
 
         Dim blnMitFehler As Boolean = False
         Dim blnWirklichWiederInstallieren As Boolean

@@ -16,6 +16,7 @@ Public Class frmFolder
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         gblnfrmFolderOK = False
+        Me.Close()
         Me.Dispose()
     End Sub
 
@@ -27,6 +28,7 @@ Public Class frmFolder
             gstrfrmFolder = gstrfrmFolder & "\"
         End If
         gblnfrmFolderOK = True
+        Me.Close()
         Me.Dispose()
     End Sub
 

@@ -29,7 +29,7 @@ Public Class frmHaupt
             gstrAddOnSeasonSound = "SOMMER"
         End If
     End Sub
-    Private Sub imgWinter_Click()
+    Private Sub imgWinter_Click() Handles imgWinter.Click
         If chkSeasonSound.Checked = True Then
             chkSeasonSound.CheckState = CheckState.Unchecked
         Else
@@ -44,7 +44,7 @@ Public Class frmHaupt
             gstrAddOnNoLevelCrossSound = "AUS"
         End If
     End Sub
-    Private Sub imgSchranke_Click()
+    Private Sub imgSchranke_Click() Handles imgSchranke.Click
         If chkNoLevelCrossSound.Checked = True Then
             chkNoLevelCrossSound.CheckState = CheckState.Unchecked
         Else
@@ -59,7 +59,7 @@ Public Class frmHaupt
             gstrAddOnWheelsToSlow = "AUS"
         End If
     End Sub
-    Private Sub imgRad_Click()
+    Private Sub imgRad_Click() Handles imgRad.Click
         If chkWheelsToSlow.Checked = True Then
             chkWheelsToSlow.CheckState = CheckState.Unchecked
         Else
@@ -74,7 +74,7 @@ Public Class frmHaupt
             gstrAddOnSigLightsOff = "AUS"
         End If
     End Sub
-    Private Sub imgSignal_Click()
+    Private Sub imgSignal_Click() Handles imgSignal.Click
         If chkSigLightsOff.Checked = True Then
             chkSigLightsOff.CheckState = CheckState.Unchecked
         Else

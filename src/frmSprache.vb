@@ -1,6 +1,6 @@
 Public Class frmSprache
 
-    Private Sub Form_Load()
+    Private Sub Form_Load() Handles Me.Load
 
         Dim objControl As Object
 
@@ -10,7 +10,7 @@ Public Class frmSprache
         'Farbe der Formularinhalte setzen 
         For Each objControl In Me.Controls
 
-            objControl.BackColor = gclrbackFarbe
+            objControl.BackColor = ColorTranslator.FromOle(CInt(gclrbackFarbe))
 
         Next
 
@@ -33,6 +33,7 @@ Public Class frmSprache
         ' Set after the language so a true flag always comes with a stored choice.
         gblnSpracheGewaehlt = True
 
+        Me.Close()
         Me.Dispose()
 
 

@@ -3,6 +3,7 @@ Public Class frmInstallHelp
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
 
         ' The form has no control box, so this button is the only way to close it.
+        Me.Close()
         Me.Dispose()
 
     End Sub

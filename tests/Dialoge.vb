@@ -1,11 +1,13 @@
 ''' <summary>
 ''' MsgBox and ShowDialog wait for a click: a timer on the test's thread finds the open dialog and
-''' answers it with the next answer in turn (the text of a button, or an action on the form).
+''' answers it with the next answer in turn (the text of a button, or an action on the form). A
+''' dialog that no answer waits for is closed and fails the test, so no test hangs.
 ''' </summary>
 Friend Module basDialoge
     Private mobjAntworten As New Queue(Of Func(Of Form, Boolean))
     Private WithEvents mobjUhr As Timer
     Friend gstrGesehen As New List(Of String)    'Titel der beantworteten Dialoge
+    Friend gstrUnerwartet As New List(Of String)
 
     Friend Sub Antworte(strKnopf As String)
         Antworte(Function(f) Klicke(f, strKnopf))
@@ -13,10 +15,6 @@ Friend Module basDialoge
 
     Friend Sub Antworte(objAntwort As Func(Of Form, Boolean))
         mobjAntworten.Enqueue(objAntwort)
-        If mobjUhr Is Nothing Then
-            mobjUhr = New Timer With {.Interval = 150}
-            mobjUhr.Start()
-        End If
     End Sub
 
     Friend Sub Antworte(Of T As Form)(objAktion As Action(Of T))
@@ -27,16 +25,20 @@ Friend Module basDialoge
                  End Function)
     End Sub
 
-    Friend Sub AlleBeantwortet()
+    ''' <summary>Starts the answering timer on the calling (the test's UI) thread.</summary>
+    Friend Sub Beantworten()
+        mobjAntworten.Clear() : gstrGesehen.Clear() : gstrUnerwartet.Clear()
+        mobjUhr = New Timer With {.Interval = 100}
+        mobjUhr.Start()
+    End Sub
+
+    Friend Sub Beenden()
+        mobjUhr.Stop()
+        Assert.Empty(gstrUnerwartet)
         Assert.Equal(0, mobjAntworten.Count)
     End Sub
 
-    Friend Sub Vergessen()
-        mobjAntworten.Clear()
-        gstrGesehen.Clear()
-    End Sub
-
-    Private Function Klicke(objForm As Form, strKnopf As String) As Boolean
+    Friend Function Klicke(objForm As Control, strKnopf As String) As Boolean
         For Each objKnopf In Knoepfe(objForm)
             If objKnopf.Text.Replace("&", "") = strKnopf Then
                 objKnopf.PerformClick()
@@ -56,14 +58,15 @@ Friend Module basDialoge
     End Function
 
     Private Sub mobjUhr_Tick(sender As Object, e As EventArgs) Handles mobjUhr.Tick
-        If mobjAntworten.Count = 0 Then Return
         For Each objForm In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             If objForm.Visible AndAlso objForm.Modal Then
                 Dim strTitel = objForm.Text
-                If mobjAntworten.Peek()(objForm) Then
+                If mobjAntworten.Count = 0 Then
+                    gstrUnerwartet.Add(strTitel)
+                    objForm.Close()
+                ElseIf mobjAntworten.Peek()(objForm) Then
                     mobjAntworten.Dequeue()
                     gstrGesehen.Add(strTitel)
-                    Console.WriteLine("Dialog: " & strTitel)
                 End If
                 Return
             End If

@@ -1,3 +1,21 @@
-''' <summary>The jobs that end in End, each begun as the program begins it.</summary>
+''' <summary>The jobs that end in End (which ends the whole process), each begun as the program begins it.</summary>
 Public Module basKindAblaeufe
+    ''' <summary>What Main runs after the licence check.</summary>
+    Friend Sub WieMainNachDerPruefung()
+        subInstallationsStatusErmitteln()
+        If Not File.Exists(Echt(gstrUSBStickPath & "Daten\BStE.ini")) Then
+            Do While Not gblnSpracheGewaehlt
+                Formen.frmSprache.ShowDialog()
+            Loop
+        End If
+        Application.Run(Formen.frmHaupt)
+    End Sub
+
+    ''' <summary>A try by hand: the main window on a stick whose settings name an installed add-on.</summary>
+    Public Sub Hauptfenster()
+        HinterDerPruefung("Hand")
+        AddOnAnlegen()
+        Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "AddOnPath" & vbTab & "->" & vbTab & gstrAddOnPath & vbCrLf & "Sprache" & vbTab & "->" & vbTab & "DE" & vbCrLf)
+        WieMainNachDerPruefung()
+    End Sub
 End Module

@@ -55,3 +55,30 @@ Friend Module basUmgebung
         Return File.ReadAllText(Echt(gstrUSBStickPath & "Daten\BStE.ini"))
     End Function
 End Module
+
+Friend Module basFaden
+    ''' <summary>The program's default forms (its My.Forms) on this thread.</summary>
+    Friend ReadOnly Property Formen As Global.EvroTo.My.MyProject.MyForms
+        Get
+            Return Global.EvroTo.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>Runs a test's body on a thread of its own, so it gets fresh default forms (My.Forms).</summary>
+    Friend Sub AufEigenemFaden(objAblauf As Action)
+        Dim objFehler As Exception = Nothing
+        Dim objFaden As New Threading.Thread(Sub()
+                                                 Try
+                                                     Beantworten()
+                                                     objAblauf()
+                                                     Beenden()
+                                                 Catch ex As Exception
+                                                     objFehler = ex
+                                                 End Try
+                                             End Sub)
+        objFaden.SetApartmentState(Threading.ApartmentState.STA)
+        objFaden.Start()
+        objFaden.Join()
+        If objFehler IsNot Nothing Then Throw New Exception(objFehler.Message, objFehler)
+    End Sub
+End Module

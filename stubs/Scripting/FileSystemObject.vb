@@ -186,7 +186,7 @@ Public Class FsoFolder
     Public ReadOnly Property Files As List(Of FsoFile)
         Get
             Dim objListe As New List(Of FsoFile)
-            For Each strDatei In Directory.GetFiles(mstrPfad)
+            For Each strDatei In Sortiert(Directory.GetFiles(mstrPfad))
                 objListe.Add(New FsoFile(strDatei))
             Next
             Return objListe
@@ -196,12 +196,18 @@ Public Class FsoFolder
     Public ReadOnly Property SubFolders As List(Of FsoFolder)
         Get
             Dim objListe As New List(Of FsoFolder)
-            For Each strOrdner In Directory.GetDirectories(mstrPfad)
+            For Each strOrdner In Sortiert(Directory.GetDirectories(mstrPfad))
                 objListe.Add(New FsoFolder(strOrdner))
             Next
             Return objListe
         End Get
     End Property
+
+    ''' <summary>In name order, without regard to case, as Windows lists a folder.</summary>
+    Private Shared Function Sortiert(strNamen As String()) As String()
+        Array.Sort(strNamen, StringComparer.OrdinalIgnoreCase)
+        Return strNamen
+    End Function
 End Class
 
 Public Class FsoDrive
