@@ -67,6 +67,7 @@ Friend Module basDialoge
                 ElseIf mobjAntworten.Peek()(objForm) Then
                     mobjAntworten.Dequeue()
                     gstrGesehen.Add(strTitel)
+                    Console.WriteLine("Dialog: " & strTitel)
                 End If
                 Return
             End If

@@ -82,3 +82,27 @@ Friend Module basFaden
         If objFehler IsNot Nothing Then Throw New Exception(objFehler.Message, objFehler)
     End Sub
 End Module
+
+Friend Module basSimulatoren
+    ''' <summary>The simulator stand-ins of stubs/simulators.</summary>
+    Friend Function Simulator(strName As String) As String
+        Return Path.GetFullPath(Path.Combine(gstrBasis, "..", "stubs", "simulators", strName))
+    End Function
+
+    ''' <summary>Waits up to 10 seconds for the lines a simulator stand-in recorded.</summary>
+    Friend Function Aufgezeichnet(strDatei As String) As String()
+        For i = 1 To 100
+            If File.Exists(strDatei) AndAlso File.ReadAllText(strDatei).EndsWith(vbLf) Then Return File.ReadAllLines(strDatei)
+            Threading.Thread.Sleep(100)
+        Next
+        Return {}
+    End Function
+
+    ''' <summary>Closes the simulator windows the train.exe stand-in opened.</summary>
+    Friend Sub SimulatorFensterSchliessen()
+        For Each objProzess In Process.GetProcessesByName("xmessage")
+            objProzess.Kill()
+            objProzess.WaitForExit()
+        Next
+    End Sub
+End Module

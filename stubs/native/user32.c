@@ -63,9 +63,9 @@ static char *titel(long hwnd)
     return name;
 }
 
-/* GetWindowText(hwnd, buffer, size): copies the title and returns its length. The program's
-   Declare Auto binds to this ANSI form on Mono here (one byte a character, UTF-8 text). */
-int GetWindowTextA(long hwnd, char *puffer, int groesse)
+/* GetWindowText(hwnd, buffer, size): copies the title and returns its length. Mono binds the
+   program's Declare Auto to this exact name, with a buffer of one byte a character (UTF-8). */
+int GetWindowText(long hwnd, char *puffer, int groesse)
 {
     char *name = titel(hwnd);
     int laenge = 0;
@@ -80,9 +80,4 @@ int GetWindowTextA(long hwnd, char *puffer, int groesse)
     }
     free(name);
     return laenge;
-}
-
-int GetWindowText(long hwnd, char *puffer, int groesse)
-{
-    return GetWindowTextA(hwnd, puffer, groesse);
 }
