@@ -22,7 +22,7 @@ Public Class frmHaupt
         End If
     End Sub
 
-    Private Sub chkSeasonSound_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSeasonSound.Click
+    Private Sub chkSeasonSound_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSeasonSound.CheckedChanged
         If chkSeasonSound.Checked = True Then
             gstrAddOnSeasonSound = "WINTER"
         Else
@@ -37,7 +37,7 @@ Public Class frmHaupt
         End If
     End Sub
 
-    Private Sub chkNoLevelCrossSound_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkNoLevelCrossSound.Click
+    Private Sub chkNoLevelCrossSound_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkNoLevelCrossSound.CheckedChanged
         If chkNoLevelCrossSound.Checked = True Then
             gstrAddOnNoLevelCrossSound = "EIN"
         Else
@@ -52,7 +52,7 @@ Public Class frmHaupt
         End If
     End Sub
 
-    Private Sub chkWheelsToSlow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkWheelsToSlow.Click
+    Private Sub chkWheelsToSlow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkWheelsToSlow.CheckedChanged
         If chkWheelsToSlow.Checked = True Then
             gstrAddOnWheelsToSlow = "EIN"
         Else
@@ -67,7 +67,7 @@ Public Class frmHaupt
         End If
     End Sub
 
-    Private Sub chkSigLightsOff_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSigLightsOff.Click
+    Private Sub chkSigLightsOff_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSigLightsOff.CheckedChanged
         If chkSigLightsOff.Checked = True Then
             gstrAddOnSigLightsOff = "EIN"
         Else

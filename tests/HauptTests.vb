@@ -8,6 +8,94 @@ Public Class HauptTests
         Return Formen.frmHaupt
     End Function
 
+    Private Shared Sub Setze(strDatei As String, strInhalt As String)
+        Schreibe(gstrAddOnPath & "ROUTES\BStE\" & strDatei, strInhalt)
+    End Sub
+
+    Private Shared Function Inhalt(strDatei As String) As String
+        Return File.ReadAllText(Echt(gstrAddOnPath & "ROUTES\BStE\" & strDatei))
+    End Function
+
+    <Fact>
+    Public Sub Hauptfenster_folgt_den_gespeicherten_Optionen_und_fragt_nach_fehlendem_AddOn_Ordner()
+        AufEigenemFaden(Sub()
+                            HinterDerPruefung("Haupt")
+                            AddOnAnlegen()
+                            Dim strAddOn = gstrAddOnPath
+                            Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "AddOnPath -> C:\Versuch\Haupt\Fehlt\" & vbCrLf & "SeasonSound -> WINTER" & vbCrLf & "SigLightsOff -> EIN" & vbCrLf & "Sprache -> EN" & vbCrLf & "FensterModus -> AUS" & vbCrLf)
+                            Antworte(Of frmFolder)(Sub(f)
+                                                      f.Text1.Text = strAddOn
+                                                      f.cmdOK.PerformClick()
+                                                  End Sub)
+                            Dim objHaupt = Hauptfenster()
+                            Assert.Equal(strAddOn, gstrAddOnPath)
+                            Assert.True(objHaupt.chkSeasonSound.Checked)
+                            Assert.True(objHaupt.chkSigLightsOff.Checked)
+                            Assert.False(objHaupt.chkNoLevelCrossSound.Checked)
+                            Assert.False(objHaupt.chkFensterModus.Checked)
+                            Assert.Equal("Options", objHaupt.fraOptions.Text)
+                            Assert.False(objHaupt.cmdMSTSStart.Enabled)
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Optionsbild_schaltet_sein_Kaestchen_und_die_gespeicherte_Option()
+        AufEigenemFaden(Sub()
+                            HinterDerPruefung("Optionen", "AddOnPath -> C:\Versuch\Optionen\AddOn\" & vbCrLf)
+                            AddOnAnlegen()
+                            Dim objHaupt = Hauptfenster()
+                            For Each objBild In {objHaupt.imgWinter, objHaupt.imgSchranke, objHaupt.imgRad, objHaupt.imgSignal}
+                                Klick(objBild)
+                            Next
+                            Assert.True(objHaupt.chkSeasonSound.Checked And objHaupt.chkNoLevelCrossSound.Checked And objHaupt.chkWheelsToSlow.Checked And objHaupt.chkSigLightsOff.Checked)
+                            Assert.Equal({"WINTER", "EIN", "EIN", "EIN"}, {gstrAddOnSeasonSound, gstrAddOnNoLevelCrossSound, gstrAddOnWheelsToSlow, gstrAddOnSigLightsOff})
+                            Klick(objHaupt.imgWinter)
+                            Assert.False(objHaupt.chkSeasonSound.Checked)
+                            Assert.Equal("SOMMER", gstrAddOnSeasonSound)
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MSTS_und_Editor_Start_Optionsdateien_trk_Byte_und_Argumente()
+        AufEigenemFaden(Sub()
+                            ' The start changes the working folder, below which the drive-letter paths lie here: this
+                            ' add-on folder is named by its full path.
+                            HinterDerPruefung("MSTS", "AddOnPath -> " & Echt("C:\Versuch\MSTS\AddOn\") & vbCrLf & "SeasonSound -> WINTER" & vbCrLf & "Sprache -> EN" & vbCrLf)
+                            AddOnAnlegen()
+                            Dim strMSTS = NeuerOrdner("MSTS\MSTS")
+                            File.Copy(Simulator("train.exe"), Echt(strMSTS & "train.exe"))
+                            Formen.frmConfig.fncCreateLink(strMSTS & "train.exe", gstrAddOnPath & "train.exe.lnk")
+                            Formen.frmConfig.fncCreateLink(strMSTS & "train.exe", gstrAddOnPath & "Launcher.exe.lnk")
+                            For Each strSatz In {"SOUND\WINTER\atmo.wav", "SOUND\SOMMER\atmo.wav", "SOUND\LC\bue.wav", "SOUND\NOLC\bue.wav", "SigLight\Ein\SigLight_jm.ace", "SigLight\Aus\SigLight_jm.ace", "ACTIVITIES\DE\a.txt", "ACTIVITIES\EN\a.txt", "Manual\Manual_UpDate01_deu.pdf", "Manual\Manual_UpDate01_eng.pdf"}
+                                Setze(strSatz, strSatz)
+                            Next
+                            Directory.CreateDirectory(Echt(gstrAddOnPath & "ROUTES\BStE\TEXTURES"))
+                            Schreibe(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\KI-MSTS\lok.eng", "MSTS")
+                            Schreibe(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\KI-OR\lok.eng", "OR")
+                            Dim objHaupt = Hauptfenster()
+                            Assert.True(objHaupt.cmdMSTSStart.Enabled)
+
+                            objHaupt.cmdMSTSStart.PerformClick()
+                            SimulatorFensterSchliessen()
+                            Assert.Equal("SOUND\WINTER\atmo.wav", Inhalt("SOUND\atmo.wav"))
+                            Assert.Equal("SOUND\LC\bue.wav", Inhalt("SOUND\bue.wav"))
+                            Assert.Equal("SigLight\Ein\SigLight_jm.ace", Inhalt("TEXTURES\SigLight_jm.ace"))
+                            Assert.Equal("ACTIVITIES\EN\a.txt", Inhalt("ACTIVITIES\a.txt"))
+                            Assert.Equal("Manual\Manual_UpDate01_eng.pdf", Inhalt("Manual_UpDate01.pdf"))
+                            Assert.Equal("MSTS", File.ReadAllText(Echt(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\lok.eng")))
+                            Assert.Equal(79, File.ReadAllBytes(Echt(gstrAddOnPath & "ROUTES\BStE\BStE.trk"))(42))
+                            Assert.Contains("Train Simulator ready after", objHaupt.txtEcho.Text)
+
+                            Klick(objHaupt.chkFensterModus)
+                            objHaupt.cmdMSTSStart.PerformClick()
+                            SimulatorFensterSchliessen()
+                            objHaupt.cmdMSTSEditorStart.PerformClick()
+                            SimulatorFensterSchliessen()
+                            Assert.Equal({"-timeacceleration -mem:512 -vm:w", "-timeacceleration -mem:512", "-runeditor"}, Aufgezeichnet(Echt(strMSTS & "train.exe.args")))
+                            Assert.Contains("FensterModus" & vbTab & "->" & vbTab & "AUS", Einstellungen())
+                        End Sub)
+    End Sub
+
     <Fact>
     Public Sub Fensterzaehlung_zaehlt_ein_offenes_Simulatorfenster()
         AufEigenemFaden(Sub()

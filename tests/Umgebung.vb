@@ -27,7 +27,7 @@ Friend Module basUmgebung
         Directory.SetCurrentDirectory(gstrBasis)
         Dim strStick = NeuerOrdner(strName & "\Stick")
         Directory.CreateDirectory(Echt(strStick & "Daten"))
-        gstrUSBStickPath = strStick
+        gstrUSBStickPath = Echt(strStick)
         gstrAddOnNameROUTE = "BStE" : gstrAddOnTRKDatei = "BStE.trk"
         gstrAddOnName = "Usedom in den 1920ern UpDate01" : gstrAddOnOriginalName = "Usedom in den 1920ern"
         gstrAddOnNameEXEPur = "EvroTo" : gstrAddOnNameEXE = "EvroTo.exe"
@@ -63,6 +63,11 @@ Friend Module basFaden
             Return Global.EvroTo.My.MyProject.Forms
         End Get
     End Property
+
+    ''' <summary>A click as the user's: Control.OnClick (a check box toggles itself, then raises Click).</summary>
+    Friend Sub Klick(objControl As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objControl, {EventArgs.Empty})
+    End Sub
 
     ''' <summary>Runs a test's body on a thread of its own, so it gets fresh default forms (My.Forms).</summary>
     Friend Sub AufEigenemFaden(objAblauf As Action)
