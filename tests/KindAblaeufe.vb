@@ -11,6 +11,25 @@ Public Module basKindAblaeufe
         Application.Run(Formen.frmHaupt)
     End Sub
 
+    ''' <summary>Job 1: Main itself, up to its licence check.</summary>
+    Public Sub Start()
+        Beantworten()
+        Antworte("OK")
+        basMain.Main()
+    End Sub
+
+    ''' <summary>Job 8: an option picture and "always close" clicked, then the quit button.</summary>
+    Public Sub Ende()
+        HinterDerPruefung("Ende", "AddOnPath -> C:\Versuch\Ende\AddOn\" & vbCrLf)
+        AddOnAnlegen()
+        Beantworten()
+        subInstallationsStatusErmitteln()
+        Formen.frmHaupt.Show()
+        Klick(Formen.frmHaupt.imgWinter)
+        Klick(Formen.frmHaupt.chkAlwaysClose)
+        Formen.frmHaupt.cmdEnde.PerformClick()
+    End Sub
+
     ''' <summary>A try by hand: the main window on a stick whose settings name an installed add-on.</summary>
     Public Sub Hauptfenster()
         HinterDerPruefung("Hand")
