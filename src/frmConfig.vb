@@ -1364,6 +1364,8 @@ cmdInstalliere_Error:
         Dim FSO = CreateObject("Scripting.FileSystemObject")
         subLiesDateiFeld(gstrAddOnPath, True, "")
         gstrRegRootFileAnzahl = gintArrDateiAnzahl
+        subLiesDateiFeld(gstrAddOnPath & "ROUTES", True, "")
+        gstrRegROUTESFileAnzahl = gintArrDateiAnzahl
         subLiesDateiFeld(gstrAddOnPath & "TRAINS\TRAINSET", True, "")
         gstrRegTRAINS_TRAINSETFileAnzahl = gintArrDateiAnzahl
         subLiesDateiFeld(gstrAddOnPath & "TRAINS\CONSISTS", True, "")

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' MsgBox and ShowDialog wait for a click: a timer on the test's thread finds the open dialog and
 ''' answers it with the next answer in turn (the text of a button, or an action on the form). A
-''' dialog that no answer waits for is closed and fails the test, so no test hangs.
+''' dialog that the next answer doesn't fit is closed and fails the test, so no test hangs.
 ''' </summary>
 Friend Module basDialoge
     Private mobjAntworten As New Queue(Of Func(Of Form, Boolean))
@@ -61,13 +61,14 @@ Friend Module basDialoge
         For Each objForm In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             If objForm.Visible AndAlso objForm.Modal Then
                 Dim strTitel = objForm.Text
-                If mobjAntworten.Count = 0 Then
-                    gstrUnerwartet.Add(strTitel)
-                    objForm.Close()
-                ElseIf mobjAntworten.Peek()(objForm) Then
+                If mobjAntworten.Count > 0 AndAlso mobjAntworten.Peek()(objForm) Then
                     mobjAntworten.Dequeue()
                     gstrGesehen.Add(strTitel)
                     Console.WriteLine("Dialog: " & strTitel)
+                Else
+                    gstrUnerwartet.Add(strTitel)
+                    Console.WriteLine("Unerwartet: " & strTitel)
+                    objForm.Close()
                 End If
                 Return
             End If

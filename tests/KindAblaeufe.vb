@@ -30,6 +30,19 @@ Public Module basKindAblaeufe
         Formen.frmHaupt.cmdEnde.PerformClick()
     End Sub
 
+    ''' <summary>Job 11: an unchanged add-on uninstalled, then the configuration closed.</summary>
+    Public Sub Deinstallation()
+        KonfigTests.UnveraendertesAddOn("Deinstallation")
+        Beantworten()
+        Antworte("Yes")
+        Antworte("OK")
+        Antworte("OK")
+        Formen.frmConfig.Show()
+        Formen.frmConfig.cmdDeInstalliere.Visible = True   'the designer hides it
+        Formen.frmConfig.cmdDeInstalliere.PerformClick()
+        Formen.frmConfig.cmdClose.PerformClick()
+    End Sub
+
     ''' <summary>A try by hand: the main window on a stick whose settings name an installed add-on.</summary>
     Public Sub Hauptfenster()
         HinterDerPruefung("Hand")

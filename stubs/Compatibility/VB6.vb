@@ -15,10 +15,11 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 Return mstrPath
             End Get
             Set(value As String)
-                If Not Directory.Exists(value) Then Throw New DirectoryNotFoundException(value)
+                Dim strOrt = value.Replace("\"c, IO.Path.DirectorySeparatorChar)
+                If Not Directory.Exists(strOrt) Then Throw New DirectoryNotFoundException(value)
                 mstrPath = value
                 Items.Clear()
-                For Each strOrdner In Directory.GetDirectories(value)
+                For Each strOrdner In Directory.GetDirectories(strOrt)
                     Items.Add(IO.Path.GetFileName(strOrdner))
                 Next
                 RaiseEvent Change(Me, EventArgs.Empty)
