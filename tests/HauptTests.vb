@@ -97,6 +97,19 @@ Public Class HauptTests
     End Sub
 
     <Fact>
+    Public Sub Handbuch_nur_wenn_es_da_ist()
+        AufEigenemFaden(Sub()
+                            HinterDerPruefung("Handbuch", "AddOnPath -> C:\Versuch\Handbuch\AddOn\" & vbCrLf)
+                            AddOnAnlegen()
+                            Assert.False(Hauptfenster().cmdManual.Visible)
+                            Setze("Manual_UpDate01.pdf", "")
+                            Formen.frmHaupt.subCaptionsHauptForm()
+                            Assert.True(Formen.frmHaupt.cmdManual.Visible)
+                            Formen.frmHaupt.cmdManual.PerformClick()
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Fensterzaehlung_zaehlt_ein_offenes_Simulatorfenster()
         AufEigenemFaden(Sub()
                             Dim objFenster As New Form With {.Text = "Microsoft Train Simulator"}
@@ -127,6 +140,9 @@ Public Class HauptTests
                             Schreibe(strAkt & "BSTE01 zug a.act", "Tr_Activity ( Mode ( 2 ) Name ( ""Zug A"" ) Briefing ( ""Kurz"" ) StartTime ( 14 30 0 ) Season ( 0 ) )")
                             Schreibe(strAkt & "explore.act", "Tr_Activity ( Mode ( 0 ) Name ( ""Frei"" ) Briefing ( ""x"" ) StartTime ( 1 0 0 ) Season ( 1 ) )")
                             Schreibe(strAkt & "multi.act", "Tr_Activity ( Mode ( 3 ) Name ( ""Mehr"" ) Briefing ( ""x"" ) StartTime ( 1 0 0 ) Season ( 1 ) )")
+                            Schreibe(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\KI-MSTS\lok.eng", "MSTS")
+                            Schreibe(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\KI-OR\lok.eng", "OR")
+                            Setze("SigLight\Ein\SigLight_jm.ace", "ohne TEXTURES")
                             Dim strListe As String() = Nothing, strZeit = "", strJahreszeit = ""
                             Antworte(Of frmAufgabenListe)(Sub(f)
                                                              strListe = f.lstAufgabenListe.Items.Cast(Of String).ToArray()
@@ -141,6 +157,8 @@ Public Class HauptTests
                             Assert.Equal("Autumn", strJahreszeit)
                             Assert.Equal("1", gstrIndexLastORAct)
                             Assert.Equal({strAkt & "zug b.act"}, Aufgezeichnet(Echt(strOR & "RunActivity.exe.args")))
+                            Assert.Equal("OR", File.ReadAllText(Echt(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\lok.eng")))
+                            Assert.False(Directory.Exists(Echt(gstrAddOnPath & "ROUTES\BStE\TEXTURES")))
                         End Sub)
     End Sub
 End Class
