@@ -43,11 +43,24 @@ Public Module basKindAblaeufe
         Formen.frmConfig.cmdClose.PerformClick()
     End Sub
 
-    ''' <summary>A try by hand: the main window on a stick whose settings name an installed add-on.</summary>
+    ''' <summary>A try by hand: the main window on a stick whose settings name an installed add-on
+    ''' (by its full path, as the MSTS start changes the working folder), with the option sets, an
+    ''' activity, the simulator stand-ins and an update folder beside the program.</summary>
     Public Sub Hauptfenster()
         HinterDerPruefung("Hand")
+        gstrAddOnPath = Echt(gstrAddOnPath)
         AddOnAnlegen()
-        Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "AddOnPath" & vbTab & "->" & vbTab & gstrAddOnPath & vbCrLf & "Sprache" & vbTab & "->" & vbTab & "DE" & vbCrLf)
+        For Each strSatz In {"SOUND\WINTER\atmo.wav", "SOUND\SOMMER\atmo.wav", "ACTIVITIES\DE\x.txt", "Manual\Manual_UpDate01_deu.pdf"}
+            Schreibe(gstrAddOnPath & "ROUTES\BStE\" & strSatz, strSatz)
+        Next
+        Schreibe(gstrAddOnPath & "ROUTES\BStE\ACTIVITIES\BSTE01 Morgen.act", "Tr_Activity ( Mode ( 2 ) Name ( ""Morgenzug"" ) Briefing ( ""Fahren Sie\n""+""nach Swinemünde"" ) StartTime ( 8 5 0 ) Season ( 1 ) )")
+        Dim strMSTS = NeuerOrdner("Hand\MSTS")
+        File.Copy(Simulator("train.exe"), Echt(strMSTS & "train.exe"))
+        Formen.frmConfig.fncCreateLink(strMSTS & "train.exe", gstrAddOnPath & "train.exe.lnk")
+        Formen.frmConfig.fncCreateLink(strMSTS & "train.exe", gstrAddOnPath & "Launcher.exe.lnk")
+        File.Copy(Simulator("RunActivity.exe"), Echt(NeuerOrdner("Hand\OR") & "RunActivity.exe"))
+        Schreibe("Usedom_in_den_1920ern UpDate01\ROUTES\BStE\BStE.trk", "")
+        If Environment.GetEnvironmentVariable("ERSTER_START") Is Nothing Then Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "AddOnPath -> " & gstrAddOnPath & vbCrLf)
         WieMainNachDerPruefung()
     End Sub
 End Module

@@ -2,7 +2,7 @@
 ' the program calls (Path, Drive, Change); the rest comes from ListBox and ComboBox.
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
-    ''' <summary>Lists the sub-folders of Path; a double-click on one makes it the new Path.</summary>
+    ''' <summary>Lists the sub-folders of Path (and ".." for its parent); a double-click on one makes it the new Path.</summary>
     Public Class DirListBox
         Inherits ListBox
 
@@ -19,7 +19,10 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 If Not Directory.Exists(strOrt) Then Throw New DirectoryNotFoundException(value)
                 mstrPath = value
                 Items.Clear()
-                For Each strOrdner In Directory.GetDirectories(strOrt)
+                If Directory.GetParent(IO.Path.GetFullPath(strOrt)) IsNot Nothing Then Items.Add("..")
+                Dim strOrdnerListe = Directory.GetDirectories(strOrt)
+                Array.Sort(strOrdnerListe, StringComparer.OrdinalIgnoreCase)
+                For Each strOrdner In strOrdnerListe
                     Items.Add(IO.Path.GetFileName(strOrdner))
                 Next
                 RaiseEvent Change(Me, EventArgs.Empty)
@@ -28,8 +31,10 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
             MyBase.OnDoubleClick(e)
-            If SelectedItem IsNot Nothing Then
-                Path = mstrPath.TrimEnd("\"c, "/"c) & "\" & SelectedItem.ToString()
+            If SelectedItem IsNot Nothing AndAlso SelectedItem.ToString() = ".." Then
+                Path = Directory.GetParent(IO.Path.GetFullPath(mstrPath.Replace("\"c, IO.Path.DirectorySeparatorChar).TrimEnd(IO.Path.DirectorySeparatorChar))).FullName
+            ElseIf SelectedItem IsNot Nothing Then
+                Path = IO.Path.Combine(mstrPath, SelectedItem.ToString())
             End If
         End Sub
     End Class
