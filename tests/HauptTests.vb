@@ -87,12 +87,14 @@ Public Class HauptTests
                             Assert.Contains("Train Simulator ready after", objHaupt.txtEcho.Text)
 
                             Klick(objHaupt.chkFensterModus)
+                            Klick(objHaupt.imgRad)
                             objHaupt.cmdMSTSStart.PerformClick()
                             SimulatorFensterSchliessen()
                             objHaupt.cmdMSTSEditorStart.PerformClick()
                             SimulatorFensterSchliessen()
                             Assert.Equal({"-timeacceleration -mem:512 -vm:w", "-timeacceleration -mem:512", "-runeditor"}, Aufgezeichnet(Echt(strMSTS & "train.exe.args")))
                             Assert.Contains("FensterModus" & vbTab & "->" & vbTab & "AUS", Einstellungen())
+                            Assert.Equal("OR", File.ReadAllText(Echt(gstrAddOnPath & "TRAINS\TRAINSET\BStE-Lok\lok.eng")))
                         End Sub)
     End Sub
 
