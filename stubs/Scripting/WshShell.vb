@@ -7,7 +7,6 @@ Public Class WshShell
     Public ReadOnly Property SpecialFolders(strName As String) As String
         Get
             If String.Equals(strName, "Programs", StringComparison.OrdinalIgnoreCase) Then Return FileIO.SpecialDirectories.Programs
-            If String.Equals(strName, "Desktop", StringComparison.OrdinalIgnoreCase) Then Return FileIO.SpecialDirectories.Desktop
             Return ""
         End Get
     End Property
