@@ -229,4 +229,20 @@ Public Class KonfigTests
                             Assert.Equal(Color.FromArgb(0, 153, 0).ToArgb(), objWahl.lblWarnung.ForeColor.ToArgb())
                         End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Ordnerwahl_auf_fehlendem_Ordner_zeigt_den_Arbeitsordner()
+        AufEigenemFaden(Sub()
+                            HinterDerPruefung("Fehlt")
+                            Dim strListe As String() = Nothing, strLaufwerk As String = Nothing
+                            Antworte(Of frmFolder)(Sub(f)
+                                                      strListe = f.Dir1.Items.Cast(Of String).ToArray()
+                                                      strLaufwerk = f.drvLaufwerkListBox.Drive
+                                                      f.cmdCancel.PerformClick()
+                                                  End Sub)
+                            Assert.Equal("C:\Versuch\Fehlt\AddOn\", gfncAddOnPfadWaehlen("C:\Versuch\Fehlt\AddOn\", "train.exe"))
+                            Assert.Contains("C:", strListe)
+                            Assert.StartsWith(strLaufwerk.TrimEnd("/"c), gstrBasis)
+                        End Sub)
+    End Sub
 End Class

@@ -6,9 +6,14 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
     Public Class DirListBox
         Inherits ListBox
 
-        Private mstrPath As String = Directory.GetCurrentDirectory()
+        Private mstrPath As String
 
         Public Event Change As EventHandler
+
+        ''' <summary>Starts on the current folder, as VB6's DirListBox does.</summary>
+        Public Sub New()
+            Path = Directory.GetCurrentDirectory()
+        End Sub
 
         Public Property Path As String
             Get
@@ -48,6 +53,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             For Each objDrive In DriveInfo.GetDrives()
                 Items.Add(objDrive.Name)
             Next
+            Drive = Directory.GetCurrentDirectory()   'starts on the current drive, as VB6's DriveListBox does
         End Sub
 
         Public Property Drive As String
