@@ -104,10 +104,23 @@ Public Class HauptTests
                             HinterDerPruefung("Handbuch", "AddOnPath -> C:\Versuch\Handbuch\AddOn\" & vbCrLf)
                             AddOnAnlegen()
                             Assert.False(Hauptfenster().cmdManual.Visible)
-                            Setze("Manual_UpDate01.pdf", "")
+                            Setze("Manual_UpDate01.pdf", "%PDF-1.4" & vbLf)
                             Formen.frmHaupt.subCaptionsHauptForm()
                             Assert.True(Formen.frmHaupt.cmdManual.Visible)
-                            Formen.frmHaupt.cmdManual.PerformClick()
+                            ' A viewer of the test's own, registered for PDFs in the tests' HOME until the end, records the file xdg-open hands it.
+                            Dim strBetrachter = Echt(NeuerOrdner("Handbuch\Betrachter")) & "zeige.sh"
+                            File.WriteAllText(strBetrachter, "echo ""$1"" >> ""$0.args""" & vbLf)
+                            Dim strEintrag = Environment.GetEnvironmentVariable("HOME") & "/.local/share/applications/betrachter.desktop"
+                            Dim strListe = Environment.GetEnvironmentVariable("HOME") & "/.config/mimeapps.list"
+                            Try
+                                Schreibe(strEintrag, "[Desktop Entry]" & vbLf & "Type=Application" & vbLf & "Name=Betrachter" & vbLf & "Exec=sh " & strBetrachter & " %f" & vbLf & "MimeType=application/pdf;" & vbLf)
+                                Schreibe(strListe, "[Default Applications]" & vbLf & "application/pdf=betrachter.desktop" & vbLf)
+                                Formen.frmHaupt.cmdManual.PerformClick()
+                                Assert.Equal({Echt(gstrAddOnPath & "ROUTES\BStE\Manual_UpDate01.pdf")}, Aufgezeichnet(strBetrachter & ".args"))
+                            Finally
+                                File.Delete(strEintrag)
+                                File.Delete(strListe)
+                            End Try
                         End Sub)
     End Sub
 

@@ -73,7 +73,7 @@ static int zerlegen(const char *zeile, char **argv, int max, char *puffer)
 int ShellExecuteA(void *hwnd, const char *operation, const char *file, const char *parameters,
                   const char *directory, int show)
 {
-    char datei[4096], ordner[4096], puffer[8192];
+    char datei[4096], voll[4096], ordner[4096], puffer[8192];
     char *argv[64];
     int argc = 0, rohr[2], fehler = 0;
     struct stat st;
@@ -87,8 +87,9 @@ int ShellExecuteA(void *hwnd, const char *operation, const char *file, const cha
         argv[argc++] = datei;
         argc += zerlegen(parameters, argv + argc, 62, puffer);
     } else {
+        /* A full path: xdg-open would take "C:/..." for an address with the scheme "C". */
         argv[argc++] = "xdg-open";
-        argv[argc++] = datei;
+        argv[argc++] = realpath(datei, voll) ? voll : datei;
     }
     argv[argc] = NULL;
     ordner[0] = 0;
