@@ -41,7 +41,7 @@ Public Class clsGSRegistry
         (ByVal hKey As Long, _
          ByVal dwIndex As Long, _
          ByVal lpName As String, _
-         ByVal lpcbName As Long, _
+         ByRef lpcbName As Integer, _
          ByVal lpReserved As Long, _
          ByVal lpClass As String, _
          ByVal lpcbClass As Long, _
@@ -51,16 +51,16 @@ Public Class clsGSRegistry
         (ByVal hKey As Long, _
          ByVal dwIndex As Long, _
          ByVal lpValueName As String, _
-         ByVal lpcbValueName As Long, _
+         ByRef lpcbValueName As Integer, _
          ByVal lpReserved As Long, _
-         ByVal lpType As Long, _
-         ByVal lpData As Byte, _
-         ByVal lpcbData As Long) As Long
+         ByRef lpType As Integer, _
+         ByRef lpData As Byte, _
+         ByRef lpcbData As Integer) As Long
     Public Declare Auto Function RegOpenKeyEx Lib "advapi32.dll" (ByVal hKey As IntPtr, _
            ByVal lpSubKey As String, _
            ByVal ulOptions As Int32, _
            ByVal samDesired As Int32, _
-           ByVal phkResult As Int32) As Int32
+           ByRef phkResult As IntPtr) As Int32
     Private Declare Function RegCloseKey Lib "advapi32.dll" _
         (ByVal hKey As Long) _
         As Long
@@ -73,40 +73,40 @@ Public Class clsGSRegistry
          ByVal dwOptions As Long, _
          ByVal samDesired As Long, _
          ByVal lpSecurityAttributes As Long, _
-         ByVal phkResult As Long, _
-         ByVal lpdwDisposition As Long) As Long
+         ByRef phkResult As Long, _
+         ByRef lpdwDisposition As Integer) As Long
     Private Declare Function RegQueryValueExString Lib "advapi32.dll" _
         Alias "RegQueryValueExA" _
         (ByVal hKey As Long, _
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
-         ByVal lpType As Long, _
+         ByRef lpType As Integer, _
          ByVal lpData As String, _
-         ByVal lpcbData As Long) As Long
+         ByRef lpcbData As Integer) As Long
     Private Declare Function RegQueryValueExLong Lib "advapi32.dll" _
         Alias "RegQueryValueExA" _
         (ByVal hKey As Long, _
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
-         ByVal lpType As Long, _
-         ByVal lpData As Long, _
-         ByVal lpcbData As Long) As Long
+         ByRef lpType As Integer, _
+         ByRef lpData As Integer, _
+         ByRef lpcbData As Integer) As Long
     Private Declare Function RegQueryValueExByte Lib "advapi32.dll" _
         Alias "RegQueryValueExA" _
         (ByVal hKey As Long, _
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
-         ByVal lpType As Long, _
-         ByVal lpData As Byte, _
-         ByVal lpcbData As Long) As Long
+         ByRef lpType As Integer, _
+         ByRef lpData As Byte, _
+         ByRef lpcbData As Integer) As Long
     Private Declare Function RegQueryValueExNULL Lib "advapi32.dll" _
         Alias "RegQueryValueExA" _
         (ByVal hKey As Long, _
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
-         ByVal lpType As Long, _
+         ByRef lpType As Integer, _
          ByVal lpData As Long, _
-         ByVal lpcbData As Long) As Long
+         ByRef lpcbData As Integer) As Long
     Private Declare Function RegSetValueExString Lib "advapi32.dll" _
         Alias "RegSetValueExA" _
         (ByVal hKey As Long, _
@@ -121,7 +121,7 @@ Public Class clsGSRegistry
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
          ByVal dwType As Long, _
-         ByVal lpValue As Long, _
+         ByRef lpValue As Integer, _
          ByVal cbData As Long) As Long
     Private Declare Function RegSetValueExByte Lib "advapi32.dll" _
         Alias "RegSetValueExA" _
@@ -129,7 +129,7 @@ Public Class clsGSRegistry
          ByVal lpValueName As String, _
          ByVal lpReserved As Long, _
          ByVal dwType As Long, _
-         ByVal lpValue As Byte, _
+         ByRef lpValue As Byte, _
          ByVal cbData As Long) As Long
     Private Declare Function RegQueryInfoKey Lib "advapi32.dll" _
         Alias "RegQueryInfoKeyA" _
@@ -137,13 +137,13 @@ Public Class clsGSRegistry
          ByVal lpClass As String, _
          ByVal lpcbClass As Long, _
          ByVal lpReserved As Long, _
-         ByVal lpcSubKeys As Long, _
-         ByVal lpcbMaxSubKeyLen As Long, _
-         ByVal lpcbMaxClassLen As Long, _
-         ByVal lpcValues As Long, _
-         ByVal lpcbMaxValueNameLen As Long, _
-         ByVal lpcbMaxValueLen As Long, _
-         ByVal lpcbSecurityDescriptor As Long, _
+         ByRef lpcSubKeys As Integer, _
+         ByRef lpcbMaxSubKeyLen As Integer, _
+         ByRef lpcbMaxClassLen As Integer, _
+         ByRef lpcValues As Integer, _
+         ByRef lpcbMaxValueNameLen As Integer, _
+         ByRef lpcbMaxValueLen As Integer, _
+         ByRef lpcbSecurityDescriptor As Integer, _
          ByVal lpftLastWriteTime As FILETIME) As Long
     Private Declare Function RegDeleteKey Lib "advapi32.dll" _
         Alias "RegDeleteKeyA" _
@@ -378,7 +378,7 @@ Public Class clsGSRegistry
         ResultVal = RegOpenKeyEx(hKey, Section, 0&, _
                                  KEY_ENUMERATE_SUB_KEYS Or KEY_QUERY_VALUE, SubKey)
         If ResultVal = 0& Then
-            ResultVal = RegQueryInfoKey(SubKey, 0&, _
+            ResultVal = RegQueryInfoKey(SubKey, vbNullString, _
                                         0&, 0&, 0&, SubKeys, _
                                         0&, 0&, 0&, 0&, 0&, fTime)
             Do While ResultVal = 0&
@@ -513,8 +513,10 @@ Public Class clsGSRegistry
                                 ' Every other type, including big-endian DWORD and binary, is
                                 ' returned as a raw byte array.
                                 Case Else
+                                    ' A zero-length value has no first element to pass and
+                                    ' stays an empty array.
                                     ReDim TempBytes(0 To KeyRetVal - 1)
-                                    ResultVal = RegQueryValueExByte(HasOpenKey, _
+                                    If KeyRetVal > 0 Then ResultVal = RegQueryValueExByte(HasOpenKey, _
                                                                     TempBuff, 0&, _
                                                                     TempNum, _
                                                                     TempBytes(0), _
@@ -668,8 +670,10 @@ Public Class clsGSRegistry
                         If ResultVal = 0& Then RSet.Setting = TempLong
 
                     Case Else
+                        ' A zero-length value has no first element to pass and stays an
+                        ' empty array.
                         ReDim TempBytes(0 To ValueLen - 1)
-                        ResultVal = RegQueryValueExByte(HasOpenKey, SettingName, _
+                        If ValueLen > 0 Then ResultVal = RegQueryValueExByte(HasOpenKey, SettingName, _
                                                         0&, ValueType, _
                                                         TempBytes(0), ValueLen)
                         If ResultVal = 0& Then RSet.Setting = TempBytes
@@ -702,7 +706,7 @@ Public Class clsGSRegistry
         Dim DumVar As Long
         Dim TempBuff As String
         Dim TempStr As String = ""
-        Dim TempLong2Set As Long
+        Dim TempLong2Set As Integer
         Dim ResultVal As Long
 
         mvarRegError.Clear()
@@ -713,10 +717,10 @@ Public Class clsGSRegistry
         ' tested on the same value.
         If VarType(Setting) And vbArray Then
             Select Case True
-                Case VarType(Setting) And vbByte  'Byte array
+                Case VarType(Setting) = (vbArray Or vbByte)  'Byte array
                     DataType = RegDataTypes.BinaryData
                     TempBytes = Setting
-                Case VarType(Setting) And vbString  'String array
+                Case VarType(Setting) = (vbArray Or vbString)  'String array
                     DataType = RegDataTypes.MultipleText
                     For DumVar = LBound(Setting) To UBound(Setting)
                         ' Each string is followed by a null and one more null closes the list, so

@@ -77,9 +77,9 @@ Public Class clsGSRegSetting
             If VarType(mvntSetting) And vbArray Then
                 ' Maybe it's binary or multi_sz arrays...
                 Select Case True
-                    Case CBool(VarType(mvntSetting) And vbByte)
+                    Case VarType(mvntSetting) = (vbArray Or vbByte)
                         lngReturn = REG_BINARY
-                    Case CBool(VarType(mvntSetting) And vbString)
+                    Case VarType(mvntSetting) = (vbArray Or vbString)
                         lngReturn = REG_MULTI_SZ
                     Case Else
                         lngReturn = REG_NONE

@@ -40,4 +40,16 @@ Public Class DateiTests
         gsubAddOnGetDataFromRegistry(strWerte(0), strWerte(1), strWerte(2), strWerte(3), strWerte(4), strWerte(5), strWerte(6), strWerte(7), strWerte(8), strWerte(9), strWerte(10), strWerte(11), strWerte(12), strWerte(13), strWerte(14), strWerte(15))
         Assert.Equal("DE", strWerte(6))
     End Sub
+
+    <Fact>
+    Public Sub Registrywert_Felder_nach_ihrem_Elementtyp()
+        Dim objWert As New clsGSRegSetting With {.Setting = New Byte() {1}}
+        Assert.Equal(3L, objWert.RegDataType)         'REG_BINARY
+        objWert.Setting = New String() {"a"}
+        Assert.Equal(7L, objWert.RegDataType)         'REG_MULTI_SZ
+        For Each objFeld In {CObj(New Integer() {1}), New Decimal() {1}}
+            objWert.Setting = objFeld
+            Assert.Equal(0L, objWert.RegDataType)     'REG_NONE
+        Next
+    End Sub
 End Class
