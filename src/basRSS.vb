@@ -44,6 +44,7 @@ Dim i As Integer
 ' strArraysInTXT.
 Dim strArray(16) As String
 Dim strArraysInTXT(16) As String
+On Error GoTo gsubAddOnGetDataFromRegistry_Error
     fso = CreateObject("Scripting.FileSystemObject")
 
     ' The order of these names must match the assignments below and the write order in
@@ -76,7 +77,8 @@ Dim strArraysInTXT(16) As String
             FileOpen(1, strDateiName, OpenMode.Input, OpenAccess.Read)
             Do While Not EOF(1)
                 strZeile = LineInput(1)
-                If Len(strZeile) > 0 Then
+                ' Lines without "->", such as blank lines or a section header, are skipped.
+                If InStr(strZeile, "->") > 0 Then
                     ' The key is the text before "->". For example, "Sprache<Tab>-><Tab>DE" gives
                     ' the key "Sprache".
                     strPart = Trim(Replace(Left(strZeile, InStr(strZeile, "->") - 1), vbTab, ""))
@@ -112,6 +114,13 @@ Dim strArraysInTXT(16) As String
     If strArray(14) <> "" Then strRegACTIVITIESFileAnzahl = strArray(14)
     If strArray(15) <> "" Then strSigLightsOff = strArray(15)
     If strArray(16) <> "" Then strIndexLastORAct = strArray(16)
+On Error GoTo 0
+Exit Sub
+
+gsubAddOnGetDataFromRegistry_Error:
+    ' File number 1 is closed before the error goes on to the caller, so the writer can open it.
+    FileClose(1)
+    Err.Raise(Err.Number, , Err.Description)
 End Sub
 
 ''' <summary>

@@ -242,12 +242,12 @@ err_Routine:
             ' For example, `StartTime ( 8 30 0 )` yields "8 30 0", which becomes "8:30:0".
             strAufgabeStartTime = Trim(Replace(strAufgabeStartTime, " ", ":"))
             ' Example: "8 5 0" becomes "8:5:0", then "8:5" here, then "8:05" below. "8 0 0" ends
-            ' as "8:00". Nonzero seconds are kept.
+            ' as "8:00". Nonzero seconds are kept: "8 30 5" ends as "8:30:05".
             If Mid(strAufgabeStartTime, Len(strAufgabeStartTime) - 1, 2) = ":0" Then
                 strAufgabeStartTime = Mid(strAufgabeStartTime, 1, Len(strAufgabeStartTime) - 2)
             End If
             If Mid(strAufgabeStartTime, Len(strAufgabeStartTime) - 1, 1) = ":" Then
-                strAufgabeStartTime = Replace(strAufgabeStartTime, ":", ":0")
+                strAufgabeStartTime = System.Text.RegularExpressions.Regex.Replace(strAufgabeStartTime, ":(\d)(?!\d)", ":0$1")
             End If
 
             '=========================================================
@@ -283,7 +283,10 @@ err_Routine:
 Exit Sub
 
 err_Routine:
-        ' The routine ends here. Outputs not yet written keep the values from the previous file.
+        ' The routine ends here. The file is closed, and the cleared file name makes the caller
+        ' skip it, so no values from the previous file are listed.
+        strAufgabeDateiname = ""
+        If objText IsNot Nothing Then objText.close()
         gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & vbCr & """subDatei_Lesen""" & vbCr & vbCr & Err.Description & vbCr & "Fehlernummer: " & Err.Number)
 
     End Sub

@@ -384,6 +384,7 @@ Public Class frmConfig
     ''' the list and so allows the uninstall.
     ''' </summary>
     Public Function fncCheckIfAddOnPathIsMSTSPath() As String
+        On Error GoTo fncCheckIfAddOnPathIsMSTSPath_Error
         Dim strMeldung As String = ""
         Dim FSO = CreateObject("Scripting.FileSystemObject")
         Dim intDateiAnzahl As Integer = 0
@@ -552,15 +553,13 @@ Public Class frmConfig
                 gvarMsgBoxAntwort = MsgBox("Die Deinstallation kann nicht durchgeführt werden, weil das AddOn-Verzeichnis von " & """" & gstrAddOnName & """" & " nicht dem Originalzustand entspricht:" & vbCr & vbCr _
                                        & strMeldung & vbCr & vbCr _
                                        & "Möglicherweise sind AddOn- und MSTS-Verzeichnis gleich!", _
-                                       MsgBoxStyle.AbortRetryIgnore _
-                                       Or MsgBoxStyle.YesNo, _
+                                       MsgBoxStyle.OkOnly, _
                                        "Deinstallation nicht möglich!")
             Else
                 gvarMsgBoxAntwort = MsgBox("The uninstallation can not be performed because the addon path of " & """" & gstrAddOnName & """" & " does not match the original status:" & vbCr & vbCr _
                                        & strMeldung & vbCr & vbCr _
                                        & "Maybe addon and MSTS path are the same!", _
-                                       MsgBoxStyle.AbortRetryIgnore _
-                                       Or MsgBoxStyle.YesNo, _
+                                       MsgBoxStyle.OkOnly, _
                                        "Can't uninstall!")
             End If
         Else
@@ -615,6 +614,10 @@ Public Class frmConfig
             End If
         End If
         Return strMeldung
+
+fncCheckIfAddOnPathIsMSTSPath_Error:
+        ' An error in the check is a finding of its own, so the uninstall never goes on unchecked.
+        Return strMeldung & "-" & Err.Description & ControlChars.Cr
     End Function
     Private Sub cmdDeInstalliere_Click(ByVal sender As System.Object, _
                                        ByVal e As System.EventArgs) Handles cmdDeInstalliere.Click
@@ -794,13 +797,11 @@ Public Class frmConfig
                 lblAnzeige.Text = ""
                 If UCase(gstrAddOnSprache) = "DE" Then
                     gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " ist jetzt deinstalliert.", _
-                                            MsgBoxStyle.YesNo _
-                                            Or MsgBoxStyle.AbortRetryIgnore, _
+                                            MsgBoxStyle.OkOnly, _
                                             "Dieser Zug ist abgefahren!")
                 Else
                     gvarMsgBoxAntwort = MsgBox("""" & gstrAddOnName & """" & " is now uninstalled.", _
-                                            MsgBoxStyle.YesNo _
-                                            Or MsgBoxStyle.AbortRetryIgnore, _
+                                            MsgBoxStyle.OkOnly, _
                                             "This train has departed!")
                 End If
                 gblnAusstiegNachDeinstallation = True
@@ -1013,16 +1014,14 @@ subPfadLoeschen_Error:
                                         & vbCr & gstrMSTSPath & vbCr & vbCr _
                                         & "ist identisch mit dem Pfad von Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Geben Sie einen anderen Pfad an.", _
-                                                MsgBoxStyle.AbortRetryIgnore Or _
-                                                MsgBoxStyle.YesNo, _
+                                                MsgBoxStyle.OkOnly, _
                                            "Installationsverzeichnis falsch!")
             Else
                 gvarMsgBoxAntwort = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & gstrMSTSPath & vbCr & vbCr _
                                         & "is identical to the path of Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Enter a different path.", _
-                                                MsgBoxStyle.AbortRetryIgnore Or _
-                                                MsgBoxStyle.YesNo, _
+                                                MsgBoxStyle.OkOnly, _
                                            "Installation Directory wrong!")
             End If
         ElseIf FSO.FileExists(txtInstDirectory.Text & "train.exe") Then
@@ -1031,16 +1030,14 @@ subPfadLoeschen_Error:
                                         & vbCr & txtInstDirectory.Text & vbCr & vbCr _
                                         & "ist identisch mit einem Pfad von Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Geben Sie einen anderen Pfad an.", _
-                                                MsgBoxStyle.AbortRetryIgnore Or _
-                                                MsgBoxStyle.YesNo, _
+                                                MsgBoxStyle.OkOnly, _
                                            "Installationsverzeichnis falsch!")
             Else
                 gvarMsgBoxAntwort = MsgBox("The selected path for " & """" & gstrAddOnName & """" & ":" & vbCr _
                                         & vbCr & txtInstDirectory.Text & vbCr & vbCr _
                                         & "is identical to the path of Microsoft Train Simulator!" & vbCr & vbCr _
                                         & "Enter a different path.", _
-                                                MsgBoxStyle.AbortRetryIgnore Or _
-                                                MsgBoxStyle.YesNo, _
+                                                MsgBoxStyle.OkOnly, _
                                            "Installation Directory wrong!")
             End If
         Else
@@ -1048,13 +1045,11 @@ subPfadLoeschen_Error:
             If Len(Trim(txtInstDirectory.Text)) <= 3 Then
                 If UCase(gstrAddOnSprache) = "DE" Then
                     gvarMsgBoxAntwort = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
-                                                    MsgBoxStyle.AbortRetryIgnore Or _
-                                                    MsgBoxStyle.YesNo, _
+                                                    MsgBoxStyle.OkOnly, _
                                                "Installationsverzeichnis falsch!")
                 Else
                     gvarMsgBoxAntwort = MsgBox("Installation path to short! Enter a subfolder!", _
-                                                    MsgBoxStyle.AbortRetryIgnore Or _
-                                                    MsgBoxStyle.YesNo, _
+                                                    MsgBoxStyle.OkOnly, _
                                                "Installation path wrong!")
                 End If
             Else
@@ -1235,13 +1230,11 @@ subPfadLoeschen_Error:
                 If Len(Trim(gstrAddOnPath)) <= 3 Then
                     If UCase(gstrAddOnSprache) = "DE" Then
                         gvarMsgBoxAntwort = MsgBox("Installationsverzeichnis zu kurz! Geben Sie ein Unterverzeichnis an!", _
-                                                    MsgBoxStyle.AbortRetryIgnore Or _
-                                                    MsgBoxStyle.YesNo, _
+                                                    MsgBoxStyle.OkOnly, _
                                                "Installationsverzeichnis falsch!")
                     Else
                         gvarMsgBoxAntwort = MsgBox("Installation path to short! Enter a subfolder!", _
-                                                    MsgBoxStyle.AbortRetryIgnore Or _
-                                                    MsgBoxStyle.YesNo, _
+                                                    MsgBoxStyle.OkOnly, _
                                                "Installation path wrong!")
                     End If
                 End If
@@ -1363,6 +1356,10 @@ cmdInstalliere_Error:
 
         Dim FSO = CreateObject("Scripting.FileSystemObject")
         subLiesDateiFeld(gstrAddOnPath, True, "")
+        ' The install log and the program's copy are written after this count, so they are
+        ' counted here when they are not there yet.
+        If Not FSO.FileExists(gstrAddOnPath & "LogInstUpDate01.txt") Then gintArrDateiAnzahl += 1
+        If Not FSO.FileExists(gstrAddOnPath & gstrAddOnNameEXE) And FSO.FileExists(CurDir() & "\" & gstrAddOnNameEXE) Then gintArrDateiAnzahl += 1
         gstrRegRootFileAnzahl = gintArrDateiAnzahl
         subLiesDateiFeld(gstrAddOnPath & "ROUTES", True, "")
         gstrRegROUTESFileAnzahl = gintArrDateiAnzahl

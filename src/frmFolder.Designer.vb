@@ -88,7 +88,7 @@ Partial Class frmFolder
         '
         'frmFolder
         '
-        Me.AcceptButton = Me.cmdCancel
+        Me.AcceptButton = Me.cmdOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(581, 486)

@@ -553,9 +553,9 @@ ProcError:
         End If
         If Not oFSO.FolderExists(gstrAddOnPath) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbOKOnly, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
             Else
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbOKOnly, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -575,9 +575,9 @@ ProcError:
             End If
         Else
             If UCase(gstrAddOnSprache) = "DE" Then
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " ist nicht korrekt installiert?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " ist nicht korrekt installiert?", vbOKOnly, "" & gstrAddOnName & Chr(34) & " korrekt installiert?")
             Else
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " is not correct installed?", vbAbortRetryIgnore + vbYesNo, "" & gstrAddOnName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnName & Chr(34) & " is not correct installed?", vbOKOnly, "" & gstrAddOnName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -642,18 +642,24 @@ ProcError:
             ' spent in subWarteBisTrainInTaskManager.
             Console.WriteLine("Zeit seit Train-Aufruf: " & Timer - Timer1)
 
-            If UCase(gstrAddOnSprache) = "DE" Then
-                subTextAusgabe("Train Simulator gestartet in " & Format(Timer - Timer1, "#0.00") & " Sekunden", True, True)
+            ' ShellExecute returns 32 or less when the start failed: the staged message is shown
+            ' and no simulator window is waited for.
+            If Output <= 32 Then
+                gvarMsgBoxAntwort = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
             Else
-                subTextAusgabe("Train Simulator started in " & Format(Timer - Timer1, "#0.00") & " Seconds", True, True)
-            End If
-            Timer1 = Timer
-            subWarteBisTrainInTaskManager()
-            Console.WriteLine("Zeit bis zum Auftauchen im Taskmanager: " & Timer - Timer1)
-            If UCase(gstrAddOnSprache) = "DE" Then
-                subTextAusgabe("Train Simulator bereit nach " & Format(Timer - Timer1, "#0.00") & " Sekunden", True, True)
-            Else
-                subTextAusgabe("Train Simulator ready after " & Format(Timer - Timer1, "#0.00") & " Seconds", True, True)
+                If UCase(gstrAddOnSprache) = "DE" Then
+                    subTextAusgabe("Train Simulator gestartet in " & Format(Timer - Timer1, "#0.00") & " Sekunden", True, True)
+                Else
+                    subTextAusgabe("Train Simulator started in " & Format(Timer - Timer1, "#0.00") & " Seconds", True, True)
+                End If
+                Timer1 = Timer
+                subWarteBisTrainInTaskManager()
+                Console.WriteLine("Zeit bis zum Auftauchen im Taskmanager: " & Timer - Timer1)
+                If UCase(gstrAddOnSprache) = "DE" Then
+                    subTextAusgabe("Train Simulator bereit nach " & Format(Timer - Timer1, "#0.00") & " Sekunden", True, True)
+                Else
+                    subTextAusgabe("Train Simulator ready after " & Format(Timer - Timer1, "#0.00") & " Seconds", True, True)
+                End If
             End If
             FileOpen(1, gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnNameROUTE & ".trk", OpenMode.Binary, OpenAccess.Write)
             ' Restores the byte written at 883. This only happens after
@@ -667,9 +673,8 @@ ProcError:
             Next
         End If
 
-        ' This close also applies when the simulator start failed at ShellExecute without raising
-        ' an error.
-        If gstrAddOnAlwaysClose = "EIN" Then
+        ' A failed start (ShellExecute 32 or less) leaves the window open.
+        If gstrAddOnAlwaysClose = "EIN" And Output > 32 Then
             Form_Terminate()
         End If
 
@@ -677,7 +682,11 @@ ProcExit:
         Exit Sub
 ProcError:
         ' An error jumps here and the sub ends after the message; the remaining steps of the
-        ' launch are not run.
+        ' launch are not run. The .trk file is closed and the controls are enabled again.
+        FileClose(1)
+        For Each oControl In Me.Controls
+            oControl.Enabled = True
+        Next
         gvarMsgBoxAntwort = MsgBox(mstrFehlerText, Title:=mstrFehlerTitel)
 
     End Sub
@@ -690,9 +699,9 @@ ProcError:
         oFSO = CreateObject("Scripting.FileSystemObject")
         If Not oFSO.FolderExists(gstrAddOnPath) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " nicht gefunden!", vbOKOnly, Chr(34) & gstrAddOnOriginalName & Chr(34) & " korrekt installiert?")
             Else
-                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbAbortRetryIgnore + vbYesNo, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
+                gvarMsgBoxAntwort = MsgBox(Chr(34) & gstrAddOnOriginalName & Chr(34) & " not found!", vbOKOnly, Chr(34) & gstrAddOnOriginalName & Chr(34) & " correct installed?")
             End If
             Exit Sub
         End If
@@ -733,9 +742,9 @@ ProcError:
                         Continue While
                     End If
                     If UCase(gstrAddOnSprache) = "DE" Then
-                        gvarMsgBoxAntwort = MsgBox("Start von Open Rails abgebrochen.", vbAbortRetryIgnore + vbYesNo, "Open Rails nicht gefunden!")
+                        gvarMsgBoxAntwort = MsgBox("Start von Open Rails abgebrochen.", vbOKOnly, "Open Rails nicht gefunden!")
                     Else
-                        gvarMsgBoxAntwort = MsgBox("Start of Open Rails canceled.", vbAbortRetryIgnore + vbYesNo, "Open Rails not found!")
+                        gvarMsgBoxAntwort = MsgBox("Start of Open Rails canceled.", vbOKOnly, "Open Rails not found!")
                     End If
                     Exit Sub
                 End If

@@ -31,7 +31,7 @@ Public Class DateiTests
         gsubAddOnGetDataFromRegistry(strWerte(0), strWerte(1), strWerte(2), strWerte(3), strWerte(4), strWerte(5), strWerte(6), strWerte(7), strWerte(8), strWerte(9), strWerte(10), strWerte(11), strWerte(12), strWerte(13), strWerte(14), strWerte(15))
         Assert.Equal({"C:\Addon\", "WINTER", "EIN", "alt", "AUS", "EIN", "EN", "AUS", "C:\MSTS\", "20", "1", "5", "3", "7", "EIN", "2"}, strWerte)
 
-        Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "  sprache" & vbTab & "->" & vbTab & " DE " & vbCrLf & vbCrLf & "MSTSPATH->" & vbTab & vbCrLf & "Unbekannt -> x" & vbCrLf)
+        Schreibe(gstrUSBStickPath & "Daten\BStE.ini", "[BStE]" & vbCrLf & "  sprache" & vbTab & "->" & vbTab & " DE " & vbCrLf & vbCrLf & "MSTSPATH->" & vbTab & vbCrLf & "Unbekannt -> x" & vbCrLf)
         gsubAddOnGetDataFromRegistry(strWerte(0), strWerte(1), strWerte(2), strWerte(3), strWerte(4), strWerte(5), strWerte(6), strWerte(7), strWerte(8), strWerte(9), strWerte(10), strWerte(11), strWerte(12), strWerte(13), strWerte(14), strWerte(15))
         Assert.Equal("DE", strWerte(6))
         Assert.Equal("C:\MSTS\", strWerte(8))

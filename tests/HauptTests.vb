@@ -75,6 +75,13 @@ Public Class HauptTests
                             Dim objHaupt = Hauptfenster()
                             Assert.True(objHaupt.cmdMSTSStart.Enabled)
 
+                            ' A .trk that can't be opened for writing: the message, and the window usable again.
+                            Using objSperre As New FileStream(Echt(gstrAddOnPath & "ROUTES\BStE\BStE.trk"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                                Antworte("OK")
+                                objHaupt.cmdMSTSStart.PerformClick()
+                            End Using
+                            Assert.True(objHaupt.cmdMSTSStart.Enabled And objHaupt.cmdEnde.Enabled)
+
                             objHaupt.cmdMSTSStart.PerformClick()
                             SimulatorFensterSchliessen()
                             Assert.Equal("SOUND\WINTER\atmo.wav", Inhalt("SOUND\atmo.wav"))

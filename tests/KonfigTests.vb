@@ -80,11 +80,20 @@ Public Class KonfigTests
                                 Assert.Equal("ROUTES\BStE\Manual\Manual_UpDate01_eng.pdf", File.ReadAllText(Echt(gstrAddOnPath & "ROUTES\BStE\Manual_UpDate01.pdf")))
                                 Assert.True(File.Exists(Echt(gstrAddOnPath & "EvroTo.exe")))
                                 Assert.Contains("Installation for Open Rails successfully finished", File.ReadAllText(Echt(gstrAddOnPath & "LogInstUpDate01.txt")))
-                                For Each strAnzahl In {"RootFileAnzahl" & vbTab & "->" & vbTab & "3", "ROUTESFileAnzahl" & vbTab & "->" & vbTab & "1", "ACTIVITIESFileAnzahl" & vbTab & "->" & vbTab & "1", "TRAINS_TRAINSETFileAnzahl" & vbTab & "->" & vbTab & "1"}
+                                For Each strAnzahl In {"RootFileAnzahl" & vbTab & "->" & vbTab & "5", "ROUTESFileAnzahl" & vbTab & "->" & vbTab & "1", "ACTIVITIESFileAnzahl" & vbTab & "->" & vbTab & "1", "TRAINS_TRAINSETFileAnzahl" & vbTab & "->" & vbTab & "1"}
                                     Assert.Contains(strAnzahl, Einstellungen())
                                 Next
                                 Assert.True(File.Exists(Path.Combine(Programme(), "EvroTo.lnk")))
                                 Assert.True(objKonfig.cmdDeInstalliere.Enabled)
+
+                                ' A reinstall whose log can't be written: the window is usable again.
+                                File.Delete(Echt(gstrAddOnPath & "LogInstUpDate01.txt"))
+                                Directory.CreateDirectory(Echt(gstrAddOnPath & "LogInstUpDate01.txt"))
+                                Antworte("Yes")
+                                Antworte("No")
+                                objKonfig.cmdInstalliere.PerformClick()
+                                Assert.True(objKonfig.cmdClose.Enabled)
+                                Assert.Equal("", objKonfig.lblAnzeige.Text)
                             Finally
                                 Directory.Delete(Echt(mstrQuelle), True)
                             End Try
@@ -150,6 +159,14 @@ Public Class KonfigTests
                             objKonfig.cmdDeInstalliere.Visible = True   'the designer hides it
                             objKonfig.cmdDeInstalliere.PerformClick()
                             Assert.Contains("Deinstallation nicht möglich, weil:", objKonfig.txtAusgabe.Text)
+                            Assert.True(File.Exists(Echt(gstrAddOnPath & "ROUTES\BStE\BStE.trk")))
+
+                            ' A check that fails with an error refuses as well.
+                            File.Delete(Echt(gstrAddOnPath & "train.exe"))
+                            gstrRegRootFileAnzahl = "3000000000"
+                            Antworte("Yes")
+                            objKonfig.cmdDeInstalliere.PerformClick()
+                            Assert.Contains("overflow", objKonfig.txtAusgabe.Text)
                             Assert.True(File.Exists(Echt(gstrAddOnPath & "ROUTES\BStE\BStE.trk")))
                         End Sub)
         Dim objKind = ImKind("Deinstallation")
