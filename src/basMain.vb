@@ -164,13 +164,13 @@ Module basMain
         gstrAddOnNameROUTE = "BStE"               'Dieser Name wird für die Route und für das ROUTES-Verzeichnis verwendet (gibt es )
         gstrAddOnNameEXEPur = objAssemblyName.Name      'ClassFilename (Internname=Startname des Addons)! bei alle Installationen gleich!
         ' The exe name follows the assembly name, so renaming the assembly changes the name
-        ' searched for at 327.
+        ' searched for in fEnumWindowsCallBack.
         gstrAddOnNameEXE = gstrAddOnNameEXEPur & ".exe"   'Dateiname in der Registry (muss gleich auch das Start-ZIP-Ausführname sein!)
         gstrAddOnName = "Usedom in den 1920ern UpDate01"                      'aktueller Name des Addons. kann auch "BStE", oder "Passau im Wandel der Zeit" sein.(mit blanks)
         gstrAddOnOriginalName = "Usedom in den 1920ern"              'Original-Dateiname ohne UpDate-Hinweisangabe
         ' Example result: "Usedom in den 1920ern UpDate01"  Start, quoted and with two spaces. The
-        ' callback at 327 needs an exact match, so the main form's title must be built the same
-        ' way.
+        ' fEnumWindowsCallBack needs an exact match, so the main form's title must be built the
+        ' same way.
         gstrFrmHauptText = Chr(34) & gstrAddOnName & Chr(34) & "  Start"  'frmMaike.Text, "...UpDate_01.exe!" oder "UpDate01.exe!" etc.muss gleichlautend sein
         ' Left(..., 3) keeps only the drive root of Program Files, e.g. "C:\", giving
         ' C:\syririo\MSTSAddOns\Usedom_in_den_1920ern\ with spaces replaced by underscores.
@@ -434,8 +434,7 @@ Module basMain
         For Each objF In objFoI                  'nimm alle auf im Schleifenverfahren, eins nach dem anderen.
             If InStr(objF.Name.ToString, strSuffix) > 0 Or strSuffix = "" Then
                 intF += 1
-                ' The count starts at the folder count (366), so it equals the highest filled
-                ' index.
+                ' The count starts at the folder count, so it equals the highest filled index.
                 gintArrDateiAnzahl += 1
                 ReDim Preserve gstrArrDateiNamen(intF)      'obj.name kann ziemlich lange sein...?
                 gstrArrDateiNamen(intF) = objF.Name

@@ -610,8 +610,8 @@ ProcError:
                 oControl.Enabled = False
             Next
             ' Byte 43 (1-based, binary mode) of the route's .trk file is set to 48 before launch
-            ' and set back to 79 at 921 once a simulator window has been counted. The read-only
-            ' attribute is cleared at 844 so that both writes can open the file.
+            ' and set back to 79 below once a simulator window has been counted. The read-only
+            ' attribute was cleared above so that both writes can open the file.
             FileOpen(1, gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnNameROUTE & ".trk", OpenMode.Binary, OpenAccess.Write)
             FilePut(1, CByte(48), 43)
             FileClose(1)
@@ -635,7 +635,7 @@ ProcError:
                 End If
             Else
                 ' The editor starts through Launcher.exe.lnk. Its button is still enabled or
-                ' disabled by the presence of train.exe.lnk at 677.
+                ' disabled by the presence of train.exe.lnk in subCaptionsHauptForm.
                 Output = ShellExecute(0, "", gstrAddOnPath & "Launcher.exe.lnk", "-runeditor", "", 1)
             End If
             ' Timer1 is measured twice: first the time until ShellExecute returns, then the time
@@ -662,7 +662,7 @@ ProcError:
                 End If
             End If
             FileOpen(1, gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\" & gstrAddOnNameROUTE & ".trk", OpenMode.Binary, OpenAccess.Write)
-            ' Restores the byte written at 883. This only happens after
+            ' Restores the byte written before the launch. This only happens after
             ' subWarteBisTrainInTaskManager returns, so the simulator has up to 28 seconds of
             ' start-up with the value 48 in place.
             FilePut(1, CByte(79), 43)

@@ -11,14 +11,14 @@ Public Module basKindAblaeufe
         Application.Run(Formen.frmHaupt)
     End Sub
 
-    ''' <summary>Job 1: Main itself, up to its licence check.</summary>
+    ''' <summary>Main itself, up to its licence check.</summary>
     Public Sub Start()
         Beantworten()
         Antworte("OK")
         basMain.Main()
     End Sub
 
-    ''' <summary>Job 8: an option picture and "always close" clicked, then the quit button.</summary>
+    ''' <summary>An option picture and "always close" clicked, then the quit button.</summary>
     Public Sub Ende()
         HinterDerPruefung("Ende", "AddOnPath -> C:\Versuch\Ende\AddOn\" & vbCrLf)
         AddOnAnlegen()
@@ -30,7 +30,7 @@ Public Module basKindAblaeufe
         Formen.frmHaupt.cmdEnde.PerformClick()
     End Sub
 
-    ''' <summary>Job 11: an unchanged add-on uninstalled, then the configuration closed.</summary>
+    ''' <summary>An unchanged add-on uninstalled, then the configuration closed.</summary>
     Public Sub Deinstallation()
         KonfigTests.UnveraendertesAddOn("Deinstallation")
         Beantworten()
