@@ -353,23 +353,23 @@ Module basMain
         ' A non-zero return keeps EnumWindows going through all top-level windows.
         fEnumWindowsCallBack = 1
 
-        Dim strA As String = Space(260)
+        Dim strFensterTitel As String = Space(260)
         ' GetWindowText returns the number of characters copied, so Left drops the rest of the
         ' 260-space buffer. Longer titles are cut at 259 characters.
-        Dim lngR As Long = GetWindowText(hWnd, strA, 260)
-        strA = Left(strA, lngR)                                                'Well in strA steht nicht nur der Titel, es ist irgendein Windowstitel
+        Dim lngTitelLaenge As Long = GetWindowText(hWnd, strFensterTitel, 260)
+        strFensterTitel = Left(strFensterTitel, lngTitelLaenge)                        'Well in strFensterTitel steht nicht nur der Titel, es ist irgendein Windowstitel
 
         ' In VB And binds tighter than Or. This counts a title that contains "Train Simulator" and
         ' doesn't end in a space, or any title containing "FÜHRERSTAND-EDITOR". InStr gives a
         ' position, and the bitwise And with -1 keeps it non-zero only when the space test is
         ' True. Any window title counts, e.g. an explorer window.
-        If InStr(strA, "Train Simulator") And (Not Right(strA, 1) = " ") Or _
-           InStr(strA, "FÜHRERSTAND-EDITOR") Then
+        If InStr(strFensterTitel, "Train Simulator") And (Not Right(strFensterTitel, 1) = " ") Or _
+           InStr(strFensterTitel, "FÜHRERSTAND-EDITOR") Then
             gintTrainInstanzenZaehler += 1
         End If
         ' Only exact title matches count: the bare assembly name, or the full main-form title
         ' built in Main.
-        If strA = objAssemblyName.Name Or strA = gstrFrmHauptText Then gintAppZaehler += 1 'einmal pures Addon (kein 01.00 am schluß), und einmal den Window-Text zählen.
+        If strFensterTitel = objAssemblyName.Name Or strFensterTitel = gstrFrmHauptText Then gintAppZaehler += 1 'einmal pures Addon (kein 01.00 am schluß), und einmal den Window-Text zählen.
 
     End Function
 
@@ -490,10 +490,10 @@ FileCheckError:
         gstrMSTSPath = My.Computer.FileSystem.SpecialDirectories.ProgramFiles & "\" & "Microsoft Games\Train Simulator" & "\"
 
         '2. neuen Pfad für MSTS erzeugen und mit dem aus der Registry vergleichen
-        Dim strPath_Z0 As String = fncMSTSPathFromRegistry() & "\"
+        Dim strRegistryPfad As String = fncMSTSPathFromRegistry() & "\"
         ' The registry path replaces the Program Files default only when its folder and train.exe
         ' both exist.
-        If objFSO.FolderExists(strPath_Z0) And objFSO.FileExists(strPath_Z0 & "train.exe") Then gstrMSTSPath = strPath_Z0  'Registry-Entry check, kein Path. aber installer Path check.
+        If objFSO.FolderExists(strRegistryPfad) And objFSO.FileExists(strRegistryPfad & "train.exe") Then gstrMSTSPath = strRegistryPfad  'Registry-Entry check, kein Path. aber installer Path check.
 
         ' In a single-line If, both statements after Else belong to it. The path is cleared only
         ' when train.exe isn't found.

@@ -229,40 +229,40 @@ Public Class frmConfig
     End Sub
 
     Private Sub frmConfig_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim caption_control
+        Dim objControl
        
         ' Child controls inherit the form's BackColor, so buttons found by their "cmd" name prefix
         ' are set back to the system control colour. Controls collections are not recursive, so
         ' each group box is walked on its own.
         Me.BackColor = ColorTranslator.FromOle(gclrbackFarbe)
 
-        For Each caption_control In Me.Controls
-            If Strings.Left(caption_control.name, 3) = "cmd" Then
-                caption_control.BackColor = System.Drawing.SystemColors.Control
+        For Each objControl In Me.Controls
+            If Strings.Left(objControl.name, 3) = "cmd" Then
+                objControl.BackColor = System.Drawing.SystemColors.Control
             End If
         Next
 
-        For Each caption_control In Me.fraAddOnPath.Controls
-            If Strings.Left(caption_control.name, 3) = "cmd" Then
-                caption_control.BackColor = System.Drawing.SystemColors.Control
+        For Each objControl In Me.fraAddOnPath.Controls
+            If Strings.Left(objControl.name, 3) = "cmd" Then
+                objControl.BackColor = System.Drawing.SystemColors.Control
             End If
         Next
 
-        For Each caption_control In Me.fraAddOnConfig.Controls
-            If Strings.Left(caption_control.name, 3) = "cmd" Then
-                caption_control.BackColor = System.Drawing.SystemColors.Control
+        For Each objControl In Me.fraAddOnConfig.Controls
+            If Strings.Left(objControl.name, 3) = "cmd" Then
+                objControl.BackColor = System.Drawing.SystemColors.Control
             End If
         Next
 
-        For Each caption_control In Me.fraMSTSConfig.Controls
-            If Strings.Left(caption_control.name, 3) = "cmd" Then
-                caption_control.BackColor = System.Drawing.SystemColors.Control
+        For Each objControl In Me.fraMSTSConfig.Controls
+            If Strings.Left(objControl.name, 3) = "cmd" Then
+                objControl.BackColor = System.Drawing.SystemColors.Control
             End If
         Next
 
-        For Each caption_control In Me.fraORConfig.Controls
-            If Strings.Left(caption_control.name, 3) = "cmd" Then
-                caption_control.BackColor = System.Drawing.SystemColors.Control
+        For Each objControl In Me.fraORConfig.Controls
+            If Strings.Left(objControl.name, 3) = "cmd" Then
+                objControl.BackColor = System.Drawing.SystemColors.Control
             End If
         Next
 
@@ -1298,10 +1298,10 @@ cmdInstalliere_Error:
                               "Source path not found!")
             End If
         Else
-            Dim intB As Object
-            For Each intB In objSubfolder
-                subCopyPath01ToPath02(Path01 & intB.name & "\", _
-                                      Path02 & intB.name & "\")
+            Dim objOrdner As Object
+            For Each objOrdner In objSubfolder
+                subCopyPath01ToPath02(Path01 & objOrdner.name & "\", _
+                                      Path02 & objOrdner.name & "\")
             Next
             If FSO.FolderExists(Path01) Then
                 blnIsFolder = True
@@ -1328,9 +1328,9 @@ cmdInstalliere_Error:
 
                     objFolder = FSO.getFolder(Path01)
                     objFiles = objFolder.Files
-                    Dim intC As Object
-                    For Each intC In objFiles
-                        FSO.CopyFile(Path01 & intC.name, Path02 & intC.name)
+                    Dim objDatei As Object
+                    For Each objDatei In objFiles
+                        FSO.CopyFile(Path01 & objDatei.name, Path02 & objDatei.name)
                     Next
                     If UCase(gstrAddOnSprache) = "DE" Then
                         subTextAusgabe(Format(Timer - lngTimer, "#00.00") & " Sekunden -> ", False, False)

@@ -42,14 +42,14 @@ Public Class frmFolder
         Text1.Text = Dir1.Path
     End Sub
     Private Sub drvLaufwerkListBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles drvLaufwerkListBox.SelectedIndexChanged
-        On Error GoTo L0
+        On Error GoTo drvLaufwerkListBox_Error
 
         lblWarnung.Text = ""
-        ' An unready drive makes this assignment raise; L0 then shows the warning and Dir1 keeps
-        ' its previous path.
+        ' An unready drive makes this assignment raise; drvLaufwerkListBox_Error then shows the
+        ' warning and Dir1 keeps its previous path.
         Dir1.Path = drvLaufwerkListBox.Drive
         Exit Sub
-L0:
+drvLaufwerkListBox_Error:
         If UCase$(gstrAddOnSprache) = "DE" Then
             lblWarnung.Text = "Laufwerk nicht verfügbar!"
         Else

@@ -158,16 +158,16 @@ Public Class frmHaupt
     ''' copied for Open Rails or when the wheel option is "EIN".
     ''' </summary>
     Private Sub msubKILoksKopieren(ByVal blnOpenRails)
-        Dim oFSO, oDir, oFolder, blnSubFolders, lngStringKI
+        Dim oFSO, oDir, oFolder, oSubFolders, strLokPfad
         Dim lngSubFolderAnzahl As Integer, i As Integer
         Dim arrKI() As String
         oFSO = CreateObject("Scripting.FileSystemObject")
 
         If oFSO.FolderExists(gstrAddOnPath & "TRAINS\TRAINSET\") Then
             oFolder = oFSO.GetFolder(gstrAddOnPath & "TRAINS\TRAINSET\")
-            blnSubFolders = oFolder.subfolders
+            oSubFolders = oFolder.subfolders
             lngSubFolderAnzahl = 0
-            For Each oDir In blnSubFolders
+            For Each oDir In oSubFolders
                 lngSubFolderAnzahl = lngSubFolderAnzahl + 1
                 ' arrKI is 1-based, and slot 0 is never filled. Folders without the prefix leave
                 ' an empty slot, so the path for that slot becomes the TRAINSET folder itself. It
@@ -179,12 +179,12 @@ Public Class frmHaupt
             Next
             If lngSubFolderAnzahl > 0 Then
                 For i = 1 To lngSubFolderAnzahl
-                    lngStringKI = gstrAddOnPath & "TRAINS\TRAINSET\" & arrKI(i)
-                    If oFSO.folderexists(lngStringKI & "\KI-MSTS\") And oFSO.folderexists(lngStringKI & "\KI-OR\") Then
+                    strLokPfad = gstrAddOnPath & "TRAINS\TRAINSET\" & arrKI(i)
+                    If oFSO.folderexists(strLokPfad & "\KI-MSTS\") And oFSO.folderexists(strLokPfad & "\KI-OR\") Then
                         If blnOpenRails Or gstrAddOnWheelsToSlow = "EIN" Then
-                            subCopyOptionFiles(lngStringKI & "\KI-OR\*.*", lngStringKI)
+                            subCopyOptionFiles(strLokPfad & "\KI-OR\*.*", strLokPfad)
                         Else
-                            subCopyOptionFiles(lngStringKI & "\KI-MSTS\*.*", lngStringKI)
+                            subCopyOptionFiles(strLokPfad & "\KI-MSTS\*.*", strLokPfad)
                         End If
                     End If
                 Next
@@ -302,7 +302,7 @@ ProcError:
     End Sub
     Public Sub subCaptionsHauptForm()
         Dim oFSO
-        Dim strQTooltipp As String, strWinter As String, K131Text As String, lngstrQTooltipp As String
+        Dim strSignal As String, strWinter As String, strSchranke As String, strRad As String
         oFSO = CreateObject("Scripting.FileSystemObject")
         If UCase(gstrAddOnSprache) = "DE" Then
             fraStart.Text = "Starte " & Chr(34) & gstrAddOnName & Chr(34) & " mit..."
@@ -325,16 +325,16 @@ ProcError:
             ToolTip1.SetToolTip(chkSeasonSound, strWinter)
 
             chkNoLevelCrossSound.Text = "Bahnübergänge stumm"
-            K131Text = " Das Glockenläuten an Bahnübergängen wird abgeschaltet "
-            ToolTip1.SetToolTip(chkNoLevelCrossSound, K131Text)
+            strSchranke = " Das Glockenläuten an Bahnübergängen wird abgeschaltet "
+            ToolTip1.SetToolTip(chkNoLevelCrossSound, strSchranke)
 
             chkWheelsToSlow.Text = "Langsam drehende KI-Dampflokräder korrigieren"
-            lngstrQTooltipp = " Korrigiere zu langsam rotierende Räder von KI-Dampflokomotiven für manche MSTS-Versionen "
-            ToolTip1.SetToolTip(chkWheelsToSlow, lngstrQTooltipp)
+            strRad = " Korrigiere zu langsam rotierende Räder von KI-Dampflokomotiven für manche MSTS-Versionen "
+            ToolTip1.SetToolTip(chkWheelsToSlow, strRad)
 
             chkSigLightsOff.Text = "Signallichter aus"
-            strQTooltipp = " Lichter an den Signalen sind aus, entsprechend Tagesbetrieb "
-            ToolTip1.SetToolTip(chkSigLightsOff, strQTooltipp)
+            strSignal = " Lichter an den Signalen sind aus, entsprechend Tagesbetrieb "
+            ToolTip1.SetToolTip(chkSigLightsOff, strSignal)
             cmdKonfig.Text = "Einstellungen"
             ToolTip1.SetToolTip(cmdKonfig, " Konfiguriere " & Chr(34) & gstrAddOnName & Chr(34) & " ")
             cmdEnde.Text = "Ende"
@@ -357,16 +357,16 @@ ProcError:
             ToolTip1.SetToolTip(chkSeasonSound, strWinter)
 
             chkNoLevelCrossSound.Text = "Level crossings mute"
-            K131Text = " The bells at level crossings are switched off "
-            ToolTip1.SetToolTip(chkNoLevelCrossSound, K131Text)
+            strSchranke = " The bells at level crossings are switched off "
+            ToolTip1.SetToolTip(chkNoLevelCrossSound, strSchranke)
 
             chkWheelsToSlow.Text = "Correct slow moving AI steam locomotive wheels"
-            lngstrQTooltipp = " Correct slow rotating AI steam locomotive wheels for some MSTS versions "
-            ToolTip1.SetToolTip(chkWheelsToSlow, lngstrQTooltipp)
+            strRad = " Correct slow rotating AI steam locomotive wheels for some MSTS versions "
+            ToolTip1.SetToolTip(chkWheelsToSlow, strRad)
 
             chkSigLightsOff.Text = "Lights off at signals"
-            strQTooltipp = " Lights are off at signals, according to day operation "
-            ToolTip1.SetToolTip(chkSigLightsOff, strQTooltipp)
+            strSignal = " Lights are off at signals, according to day operation "
+            ToolTip1.SetToolTip(chkSigLightsOff, strSignal)
             cmdKonfig.Text = "Configuration"
             ToolTip1.SetToolTip(cmdKonfig, " Configure " & Chr(34) & gstrAddOnName & Chr(34) & " ")
             cmdEnde.Text = "Quit"
@@ -375,9 +375,9 @@ ProcError:
         ' The image tooltips reuse the strings set in whichever language branch ran, so they
         ' always match the checkbox tooltips.
         ToolTip1.SetToolTip(imgWinter, strWinter)
-        ToolTip1.SetToolTip(imgSchranke, K131Text)
-        ToolTip1.SetToolTip(imgRad, lngstrQTooltipp)
-        ToolTip1.SetToolTip(imgSignal, strQTooltipp)
+        ToolTip1.SetToolTip(imgSchranke, strSchranke)
+        ToolTip1.SetToolTip(imgRad, strRad)
+        ToolTip1.SetToolTip(imgSignal, strSignal)
 
 
         ' The MSTS start, window mode and editor controls depend only on train.exe.lnk in the
@@ -395,7 +395,7 @@ ProcError:
     End Sub
     Private Sub subStart()
         Dim oFSO
-        Dim strTemp2 As String
+        Dim strRegistryPfad As String
         Dim strAktuellerPfad As String
 
         On Error GoTo ProcError
@@ -493,9 +493,9 @@ ProcError:
         ' If the stored MSTS path lacks train.exe, the registry path is tried next. If neither has
         ' it, the path is cleared and gblnMSTSFound is False.
         If Not (oFSO.FolderExists(gstrMSTSPath) And oFSO.FileExists(gstrMSTSPath & "train.exe")) Then
-            strTemp2 = fncMSTSPathFromRegistry() & "\"
-            If oFSO.FolderExists(strTemp2) And oFSO.FileExists(strTemp2 & "train.exe") Then
-                gstrMSTSPath = strTemp2
+            strRegistryPfad = fncMSTSPathFromRegistry() & "\"
+            If oFSO.FolderExists(strRegistryPfad) And oFSO.FileExists(strRegistryPfad & "train.exe") Then
+                gstrMSTSPath = strRegistryPfad
             End If
         End If
         If oFSO.FolderExists(gstrMSTSPath) And oFSO.FileExists(gstrMSTSPath & "train.exe") Then
@@ -543,7 +543,7 @@ ProcError:
         Dim Output As Long
         On Error GoTo ProcError
         oFSO = CreateObject("Scripting.FileSystemObject")
-        If fncCheckObTrainNichtInTaskManager() Then
+        If fncCheckObTrainInTaskManager() Then
             If UCase(gstrAddOnSprache) = "DE" Then
                 gvarMsgBoxAntwort = MsgBox("Train Simulator läuft bereits!", Title:=gstrAddOnName)
             Else
@@ -811,14 +811,14 @@ ProcError:
 
         End While
     End Sub
-    Private Function fncCheckObTrainNichtInTaskManager()
+    Private Function fncCheckObTrainInTaskManager()
         gintTrainInstanzenZaehler = 0
         Dim lngLParam As Long
         EnumWindows(AddressOf fEnumWindowsCallBack, lngLParam)
         ' This returns the count left in gintTrainInstanzenZaehler after EnumWindows. The caller
         ' treats any nonzero count as True, so a launch is refused while one or more matching
         ' windows exist.
-        fncCheckObTrainNichtInTaskManager = gintTrainInstanzenZaehler
+        fncCheckObTrainInTaskManager = gintTrainInstanzenZaehler
     End Function
     Private Sub subTextAusgabe(ByVal strText As Object, ByVal blnZeilenumbruch As Boolean, ByVal blnZeitStempel As Boolean)
         If blnZeitStempel Then
