@@ -29,8 +29,8 @@ Module basMain
     Public gblnSpracheGewaehlt As Boolean   'Wird True, wenn der User eine Sprache gewählt hat und der Window empfang verlassen werden kann.
     Public gclrbackFarbe As Double     'frmDateiname.BackColor  'is background Color of many Windows Nebeneinander
     Public gclrFarbeGrau As Double     'the actual grey backcolor of windows, that are not in use by the moment
-    Public gclrFarbeMSTS As Double = "&H7AF3FF"     'the actual color of MSTSTrainNames in the windows
-    Public gclrFarbeORTS As Double = "&H9DE263"    'the actual color of OR Train Names in the windows
+    Public gclrFarbeMSTS As Double = &H7AF3FF     'the actual color of MSTSTrainNames in the windows
+    Public gclrFarbeORTS As Double = &H9DE263    'the actual color of OR Train Names in the windows
     Public gblnfrmFolderOK As Boolean
     Public gstrfrmFolder As String
     Public gfrmFolderText As String = "Wähle ein Verzeichnis..."  'Beginntext für die Datei-&Folder-Auswahl
@@ -432,7 +432,7 @@ Module basMain
         '--------------------------- Liste die Datei-Objekte --------------------------------
         'strSuffix kann "*.dynatrack" oder ".dynatett" oder "" sein
         For Each objF In objFoI                  'nimm alle auf im Schleifenverfahren, eins nach dem anderen.
-            If InStr(objF.Name.ToString, strSuffix) > 0 Or strSuffix = "" Then
+            If InStr(objF.Name, strSuffix) > 0 Or strSuffix = "" Then
                 intF += 1
                 ' The count starts at the folder count, so it equals the highest filled index.
                 gintArrDateiAnzahl += 1

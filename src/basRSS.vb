@@ -40,10 +40,10 @@ Dim strZeile As String
 Dim strPart As String
 Dim fso
 Dim i As Integer
-' Index 0 holds the value of the current line; indexes 1 to 16 line up with the key names in
-' strArraysInTXT.
-Dim strArray(16) As String
-Dim strArraysInTXT(16) As String
+' Index 0 holds the value of the current line; indexes 1 to gcintAddOnRegistryVarAnzahl line up
+' with the key names in strArraysInTXT.
+Dim strArray(gcintAddOnRegistryVarAnzahl) As String
+Dim strArraysInTXT(gcintAddOnRegistryVarAnzahl) As String
 On Error GoTo gsubAddOnGetDataFromRegistry_Error
     fso = CreateObject("Scripting.FileSystemObject")
 
@@ -85,7 +85,7 @@ On Error GoTo gsubAddOnGetDataFromRegistry_Error
                     ' Adding 2 skips both characters of "->", so the same line gives the value
                     ' "DE".
                     strArray(0) = Trim(Replace(Mid(strZeile, 2 + InStr(strZeile, "->")), vbTab, ""))
-                    For i = 1 To 16
+                    For i = 1 To gcintAddOnRegistryVarAnzahl
                         ' Keys match regardless of case, and unknown keys are ignored. If a key
                         ' appears more than once, the last occurrence wins.
                         If UCase(strArraysInTXT(i)) = UCase(strPart) Then
@@ -182,8 +182,8 @@ On Error GoTo gfncWriteDataToRegistry_Error
 Dim fso
 Dim i As Integer
 Dim strDateiName As String
-Dim strData(16) As Object
-Dim strDaten(16) As String
+Dim strData(gcintAddOnRegistryVarAnzahl) As Object
+Dim strDaten(gcintAddOnRegistryVarAnzahl) As String
 
     fso = CreateObject("Scripting.FileSystemObject")
 
@@ -210,7 +210,7 @@ Dim strDaten(16) As String
         ' Output mode creates the file or truncates it, so any key not written below is lost from
         ' the file.
         FileOpen(1, strDateiName, OpenMode.Output, OpenAccess.Write)
-        For i = 1 To 16
+        For i = 1 To gcintAddOnRegistryVarAnzahl
             ' Empty values are skipped. PrintLine already ends the line, so the extra vbCrLf
             ' leaves a blank line, which the reader skips.
             If strData(i) > "" Then PrintLine(1, strDaten(i) & vbTab & "->" & vbTab & strData(i) & vbCrLf)

@@ -57,7 +57,7 @@ Public Class frmConfig
                 gfrmFolderText = "Select the MSTS directory."
             End If
             
-            frmFolder.drvLaufwerkListBox.Drive = CStr(strPfadStd)
+            frmFolder.drvLaufwerkListBox.Drive = strPfadStd
             frmFolder.Dir1.Path = strPfadStd
             ' Calls frmFolder's text handler directly after setting drive and path; the Open Rails
             ' variant does not make this call.
@@ -143,7 +143,7 @@ Public Class frmConfig
 
             gstrfrmFolderTag = gstrEnthalteneDatei
 
-            frmFolder.drvLaufwerkListBox.Drive = CStr(strPfadStd)
+            frmFolder.drvLaufwerkListBox.Drive = strPfadStd
             frmFolder.Dir1.Path = strPfadStd
 
             frmFolder.ShowDialog(Me)
@@ -1273,7 +1273,6 @@ cmdInstalliere_Error:
     ''' runtime default of overwriting, so a reinstall replaces existing files.
     ''' </summary>
     Private Sub subCopyPath01ToPath02(ByVal Path01 As String, ByVal Path02 As String)
-        Dim strA As String = ""
         Dim FSO As Object
 
         Dim objFolder As Object
@@ -1289,13 +1288,13 @@ cmdInstalliere_Error:
 
         If Not FSO.FolderExists(Path01) Then
             If UCase(gstrAddOnSprache) = "DE" Then
-                strA = MsgBox(Path01, _
-                              MsgBoxStyle.OkOnly, _
-                              "Kann Quell-Pfad nicht finden!")
+                MsgBox(Path01, _
+                       MsgBoxStyle.OkOnly, _
+                       "Kann Quell-Pfad nicht finden!")
             Else
-                strA = MsgBox(Path01, _
-                              MsgBoxStyle.OkOnly, _
-                              "Source path not found!")
+                MsgBox(Path01, _
+                       MsgBoxStyle.OkOnly, _
+                       "Source path not found!")
             End If
         Else
             Dim objOrdner As Object
@@ -1474,7 +1473,7 @@ subCreateFolder_Error:
         frmFolder.Text1.Text = txtInstDirectory.Text
 
         If FSO.FolderExists(txtInstDirectory.Text) = True Then
-            frmFolder.drvLaufwerkListBox.Drive = CStr(Strings.Left(txtInstDirectory.Text, 3))
+            frmFolder.drvLaufwerkListBox.Drive = Strings.Left(txtInstDirectory.Text, 3)
         End If
 
         If FSO.FolderExists(txtInstDirectory.Text) Then
@@ -1702,13 +1701,11 @@ exit_Err:
     End Function
     Public Sub subDesktopLnkKill(ByVal strLinkName)
         Dim FSO = CreateObject("Scripting.FileSystemObject")
-        Dim xx As String
         Dim strDesktopPath As String
 
         strDesktopPath = My.Computer.FileSystem.SpecialDirectories.Desktop
 
-        xx = strDesktopPath & "\"
-        If fncKillFile(xx & strLinkName) Then
+        If fncKillFile(strDesktopPath & "\" & strLinkName) Then
         Else
             If UCase(gstrAddOnSprache) = "DE" Then
             Else

@@ -399,7 +399,6 @@ ProcError:
         Dim strAktuellerPfad As String
 
         On Error GoTo ProcError
-        Dim cls_Crypt As New class_rss_crypt
         oFSO = CreateObject("Scripting.FileSystemObject")
 
         If gstrWarnungText > "" Then
@@ -534,7 +533,6 @@ ProcError:
         ' This generic message always follows the staged one, and Resume Next continues with the
         ' line after the one that failed.
         gvarMsgBoxAntwort = MsgBox("Fehler in Sub:" & Chr(13) & Chr(34) & "subStart" & Chr(34) & Chr(13) & Chr(13) & Err.Description & Chr(13) & "Fehlernummer: " & Err.Number)
-        Resume Next
         Resume Next
     End Sub
     Private Sub subMSTSAufruf()
@@ -857,8 +855,7 @@ ProcError:
         If oFSO.FileExists(gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\Manual_UpDate01.pdf") Then
             cmdManual.Visible = True
             If blnOpenPDFManual Then
-                Dim Output As Long
-                Output = ShellExecute(0, "Open", gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\Manual_UpDate01.pdf", "", "", 1)
+                ShellExecute(0, "Open", gstrAddOnPath & "ROUTES\" & gstrAddOnNameROUTE & "\Manual_UpDate01.pdf", "", "", 1)
             End If
         Else
             cmdManual.Visible = False
